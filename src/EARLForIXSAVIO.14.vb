@@ -19,7 +19,6 @@ Partial Public Class EARLForIXSAVIO
 
 #Region "Invoke_Update_Screen"
 
-    Delegate Sub AppendRichTextboxText_Delegate(ByVal Label As RichTextBox, ByVal [text] As String)
     ''' <summary>
     ''' Invoke is synchronous, so a worker thread calling this blocks until the UI thread has
     ''' appended the text.
@@ -36,7 +35,6 @@ Partial Public Class EARLForIXSAVIO
         End If
     End Sub
 
-    Delegate Sub UpdateProgressBar_Delegate(ByVal Label As ProgressBar, ByVal [Value] As Integer)
     Public Sub UpdateProgressBar_threadsafe(ByVal Label As ProgressBar, ByVal [Value] As Integer)
         If Label.InvokeRequired Then
             Dim MyDelegate As [UpdateProgressBar_Delegate] = AddressOf UpdateProgressBar_threadsafe
@@ -47,7 +45,6 @@ Partial Public Class EARLForIXSAVIO
         End If
     End Sub
 
-    Delegate Sub UpdateLabelText_Delegate(ByVal Label As Label, ByVal [Value] As String)
     Public Sub UpdateLabelText_threadsafe(ByVal Label As Label, ByVal [Value] As String)
         If Label.InvokeRequired Then
             Dim MyDelegate As [UpdateLabelText_Delegate] = AddressOf UpdateLabelText_threadsafe

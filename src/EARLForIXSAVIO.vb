@@ -57,7 +57,7 @@ Partial Public Class EARLForIXSAVIO
                                                         "OEM Setup,2,Passkey,Splashscreen"}
     'Theme Colour Referance
     ReadOnly ThemeColour_MainPanelBackground As Color = Color.FromArgb(30, 24, 35)
-    ReadOnly MainPanelBackColor = Color.FromArgb(11, 7, 17)
+    Friend ReadOnly MainPanelBackColor = Color.FromArgb(11, 7, 17)
     ReadOnly SubPanelBackColor As Color = Color.FromArgb(17, 11, 21)
     ReadOnly ThemeColour_MainForecolour As Color = Color.Silver
     ReadOnly ThemeColour_SelectedForecolour1 As Color = Color.FromArgb(80, 80, 180)
@@ -197,10 +197,13 @@ Partial Public Class EARLForIXSAVIO
     '2 MEG FLASH
     Dim Kapture_Bytes(2097152) As Byte
     Dim KaptureBaseByte As UInt32 = 0
+    Dim Kapture_CurrentItemCount As UInt32 = 0
+    Dim Kapture_CurrentRecordIndex As UInt32 = 0
+    Dim EEPROM_AddressStart As Integer = 0
 
     'Serial Data Transmission to Device and checksum calculations
     Dim SerialData_DataToWrite(255) As Byte
-    Dim SubmitSchedule As Boolean = False
+    Friend SubmitSchedule As Boolean = False
     Dim Dropdown_Blank() As String = {"Not avalable"}
     Dim Dropdown_NoYes() As String = {"No", "Yes"}
     Dim Dropdown_DisabledEnabled() As String = {"Disabled", "Enabled"}
@@ -245,12 +248,17 @@ Partial Public Class EARLForIXSAVIO
                                     "System Pump Protect Mode",
                                     "System Run Inhibit Mode",
                                     "System Test Mode"}
-    Dim ProgrammingRequest As Boolean = False
+    Friend ProgrammingRequest As Boolean = False
 
     ''' <summary>
     ''' This holds 65536 firmware lines, indexed 0 to 65535.
     ''' </summary>
     Dim FirmwareLines(65535) As String
+    'Firmware packets carry up to MAX_LINES hex lines; the version read asks for MAX_LINES bytes
+    Const MAX_LINES As Integer = 40
+    Dim FirmwareLinesCount As Integer = 0
+    Dim FirmwareLineLoading As Integer = 0
+    Dim EndofFileLocation As Integer = 0
     'IXSAVIO RTU firmware Ready s
     Dim EKORTU_Ready As Boolean = False
     'PCB BOARD FIRMWARE READY STATE

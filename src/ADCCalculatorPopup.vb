@@ -1,0 +1,3 @@
+Public Class ADCCalculatorPopup
+
+End Class

@@ -1,0 +1,97 @@
+Imports System.Reflection
+Imports System.Threading
+Imports _IXSAVIO_RTU
+
+''' <summary>
+''' Runs the program's own main window (its My.Forms default instance) on a UI thread with a
+''' message loop, as the program does, and answers the message boxes it raises like a user.
+''' </summary>
+Public Module ProgramHost
+    Public MainWindow As EARLForIXSAVIO
+    ''' <summary>Text of every message box shown, oldest first.</summary>
+    Public ReadOnly Messages As New List(Of String)
+    ''' <summary>What the next message boxes are answered with; OK once this is empty.</summary>
+    Public ReadOnly Answers As New Queue(Of DialogResult)
+
+    ''' <summary>Starts the program once, with the serial port given saved in its settings.</summary>
+    Public Sub Start(Optional Port As String = "")
+        SyncLock Answers
+            If MainWindow IsNot Nothing Then Return
+            Global._IXSAVIO_RTU.My.MySettings.Default.Port = Port
+            Dim UIThread As New Thread(
+                Sub()
+                    Dim Watcher As New Windows.Forms.Timer With {.Interval = 50}
+                    AddHandler Watcher.Tick, AddressOf AnswerDialogs
+                    Watcher.Start()
+                    MainWindow = Global._IXSAVIO_RTU.My.MyProject.Forms.EARLForIXSAVIO
+                    Application.Run(MainWindow)
+                End Sub)
+            UIThread.SetApartmentState(ApartmentState.STA)
+            UIThread.IsBackground = True
+            UIThread.Start()
+            While MainWindow Is Nothing OrElse Not MainWindow.IsHandleCreated
+                Thread.Sleep(50)
+            End While
+            'Load ends by naming the manual under the viewer
+            WaitFor(Function() MainWindow.Label4.Text <> "", 60)
+        End SyncLock
+    End Sub
+
+    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        For Each Open As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Open.GetType().Name = "MessageBoxForm" Then
+                SyncLock Messages
+                    Messages.Add(CStr(Field(Open, "msgbox_text")))
+                    Open.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+                End SyncLock
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Runs Work on the UI thread and returns its result.</summary>
+    Public Function OnUI(Of T)(Work As Func(Of T)) As T
+        Return MainWindow.Invoke(Work)
+    End Function
+
+    Public Sub OnUI(Work As Action)
+        MainWindow.Invoke(Work)
+    End Sub
+
+    ''' <summary>Lets the program's timers and replies run for the given time.</summary>
+    Public Sub Wait(Milliseconds As Integer)
+        Thread.Sleep(Milliseconds)
+    End Sub
+
+    ''' <summary>Waits until Condition, checked on the UI thread, holds; False after Seconds.</summary>
+    Public Function WaitFor(Condition As Func(Of Boolean), Optional Seconds As Integer = 10) As Boolean
+        Dim Until As Date = Now.AddSeconds(Seconds)
+        While Now < Until
+            If OnUI(Condition) Then Return True
+            Thread.Sleep(50)
+        End While
+        Return False
+    End Function
+
+    Public Function Field(Target As Object, Name As String) As Object
+        Return Target.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Target)
+    End Function
+
+    Public Sub SetField(Target As Object, Name As String, Value As Object)
+        Target.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(Target, Value)
+    End Sub
+
+    Public Function CallPrivate(Target As Object, Name As String, ParamArray Args() As Object) As Object
+        Return Target.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Target, Args)
+    End Function
+
+    ''' <summary>Clicks a menu button, as a user would, found by the name the program gave it.</summary>
+    Public Sub ClickControl(Name As String)
+        OnUI(Sub() CType(MainWindow.Controls.Find(Name, True).Single(), Button).PerformClick())
+    End Sub
+
+    ''' <summary>Opens a side-menu entry: the app button, then its item in the fold-out.</summary>
+    Public Sub ClickMenu(App As String, Item As String)
+        ClickControl("APP_" & App)
+        ClickControl("<APP>" & App & "<ITEM>" & Item & "<END>")
+    End Sub
+End Module
