@@ -2,7 +2,7 @@ Imports System.IO.Ports
 
 Public Class COM_Settings
 
-    Private Sub COM_Settings_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub COM_Settings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'List the machine's serial ports; the box also takes a typed port name
         ComboBox1.Items.Clear()
         ComboBox1.Items.AddRange(SerialPort.GetPortNames())

@@ -16,6 +16,9 @@ Partial Public Class EARLForIXSAVIO
         ' The console is updated on every tick, even when the firmware step ends the tick early.
         UpdateConsole()
 
+        'Mono's SerialPort raises no DataReceived: hand the waiting bytes on as that event would
+        If My_Port1.IsOpen AndAlso My_Port1.BytesToRead > 0 Then My_Port1DataRX(My_Port1, EventArgs.Empty)
+
         ' The count drops by one on each tick. A reply is parsed only once the count reaches zero,
         ' and FirmwareCommunicaton checks the same condition.
         If RXCount > 0 Then RXCount -= 1
