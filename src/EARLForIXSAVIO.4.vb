@@ -186,6 +186,7 @@ Partial Public Class EARLForIXSAVIO
                         SwitchPage(0)
                     Case Is = "Console"
                         IXSAVIO_AdvancedConsole.Show()
+                        IXSAVIO_BasicConsole.Show()
                     ' Firmware update is refused silently while an EEPROM read or write is
                     ' running. ResetFirmwareScreen runs only when ManagedPanel_Diagnostic is
                     ' hidden. Both image flags and ConnectedRequest are then cleared before the

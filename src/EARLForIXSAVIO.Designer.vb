@@ -402,7 +402,7 @@ Partial Class EARLForIXSAVIO
         'PictureBox_Up
         '
         Me.PictureBox_Up.Location = New System.Drawing.Point(20, 20)
-        Me.PictureBox_Up.Size = New System.Drawing.Size(80, 80)
+        Me.PictureBox_Up.Size = New System.Drawing.Size(70, 70)
         Me.PictureBox_Up.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.PictureBox_Up.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.PictureBox_Up.Name = "PictureBox_Up"
@@ -419,24 +419,24 @@ Partial Class EARLForIXSAVIO
         '
         'PictureBox_Down
         '
-        Me.PictureBox_Down.Location = New System.Drawing.Point(120, 20)
-        Me.PictureBox_Down.Size = New System.Drawing.Size(80, 80)
+        Me.PictureBox_Down.Location = New System.Drawing.Point(110, 20)
+        Me.PictureBox_Down.Size = New System.Drawing.Size(70, 70)
         Me.PictureBox_Down.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.PictureBox_Down.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.PictureBox_Down.Name = "PictureBox_Down"
         '
         'PictureBox_Go
         '
-        Me.PictureBox_Go.Location = New System.Drawing.Point(220, 20)
-        Me.PictureBox_Go.Size = New System.Drawing.Size(80, 80)
+        Me.PictureBox_Go.Location = New System.Drawing.Point(200, 20)
+        Me.PictureBox_Go.Size = New System.Drawing.Size(70, 70)
         Me.PictureBox_Go.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.PictureBox_Go.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.PictureBox_Go.Name = "PictureBox_Go"
         '
         'PictureBox_Stop
         '
-        Me.PictureBox_Stop.Location = New System.Drawing.Point(320, 20)
-        Me.PictureBox_Stop.Size = New System.Drawing.Size(80, 80)
+        Me.PictureBox_Stop.Location = New System.Drawing.Point(290, 20)
+        Me.PictureBox_Stop.Size = New System.Drawing.Size(70, 70)
         Me.PictureBox_Stop.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.PictureBox_Stop.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.PictureBox_Stop.Name = "PictureBox_Stop"
@@ -1754,7 +1754,7 @@ Partial Class EARLForIXSAVIO
         Me.Controls.Add(Me.PanelSubMenuApp)
         Me.Controls.Add(Me.Panel1_SideBarApp)
         Me.Controls.Add(Me.Panel4)
-        Me.ClientSize = New System.Drawing.Size(1280, 860)
+        Me.ClientSize = New System.Drawing.Size(1560, 900)
         Me.Name = "EARLForIXSAVIO"
         Me.Text = "EARL for IXSAVIO"
         CType(Me.DataGridView_Setting, System.ComponentModel.ISupportInitialize).EndInit()

@@ -48,6 +48,17 @@ Public Module ProgramHost
         Next
     End Sub
 
+    ''' <summary>Waits for the given number of message boxes and returns their texts.</summary>
+    Public Function WaitMessages(Count As Integer) As String()
+        Dim Until As Date = Now.AddSeconds(10)
+        While Now < Until And Messages.Count < Count
+            Thread.Sleep(50)
+        End While
+        SyncLock Messages
+            Return Messages.ToArray()
+        End SyncLock
+    End Function
+
     ''' <summary>Runs Work on the UI thread and returns its result.</summary>
     Public Function OnUI(Of T)(Work As Func(Of T)) As T
         Return MainWindow.Invoke(Work)
