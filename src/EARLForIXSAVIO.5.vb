@@ -190,6 +190,7 @@ Partial Public Class EARLForIXSAVIO
                         Case "Analogue 4"
                             If IXSAVIO_SendUSBRead(0, &H50, Int(EEPROM_ANALOGUEINPUT4 / 256), EEPROM_ANALOGUEINPUT4 - Int(EEPROM_ANALOGUEINPUT4 / 256) * 256, 30) Then
                                 WriteToConsole("Requesting AI4 Settings Sent OK", False)
+                                SwitchPage(2)
                             Else
                                 WriteToConsole("Requesting AI4 Settings Failed to Send", False)
                                 PictureBox2.Image = My.Resources.IO_Fail
@@ -397,6 +398,25 @@ Partial Public Class EARLForIXSAVIO
             DatagridViewName.Rows(LengthOfcurrentDGV - 1).Cells(1).ReadOnly = True
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Closes the calculator pop-up and gives the main window back. OK first works the ADC value out
+    ''' from the pop-up's rows with the calculator page's own grid and formula, and puts it in the
+    ''' row that opened the pop-up.
+    ''' </summary>
+    Friend Sub CloseADCPopUp(Accepted As Boolean)
+        If Accepted Then
+            CreateADCCalculatorDGV()
+            For Row As Integer = 0 To 3
+                DataGridView_ADC.Rows(Row).Cells(1).Value = ADCCalculatorPopup.DataGridView_ADC.Rows(Row).Cells(1).Value
+            Next
+            Button_ADCCalculate_Click(Me, EventArgs.Empty)
+            DataGridView_Setting.CancelEdit()
+            DataGridView_Setting.Rows(ADC_TargetIndex).Cells(2).Value = DataGridView_ADC.Rows(4).Cells(1).Value
+        End If
+        ADCCalculatorPopup.Close()
+        Me.Enabled = True
     End Sub
 
     ''' <summary>
