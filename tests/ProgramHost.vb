@@ -87,10 +87,6 @@ Public Module ProgramHost
         Return Target.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Target)
     End Function
 
-    Public Sub SetField(Target As Object, Name As String, Value As Object)
-        Target.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(Target, Value)
-    End Sub
-
     Public Function CallPrivate(Target As Object, Name As String, ParamArray Args() As Object) As Object
         Return Target.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Target, Args)
     End Function

@@ -82,9 +82,7 @@ Public Class IXSAVIOPanel
             End If
             Try
                 Dim Count As Integer = Port.Read(Chunk, 0, Chunk.Length)
-                SyncLock Received
-                    Received.AddRange(Chunk.Take(Count))
-                End SyncLock
+                Received.AddRange(Chunk.Take(Count))
             Catch ex As TimeoutException
             End Try
             If Bootloader And BootloaderAnswered Then TakePackets() Else TakeFrames()
