@@ -323,6 +323,7 @@ Partial Class EARLForIXSAVIO
         Me.DataGridView_Setting.RowHeadersVisible = False
         Me.DataGridView_Setting.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column1, Me.Column2, Me.Value, Me.Column3})
         Me.DataGridView_Setting.Name = "DataGridView_Setting"
+        AddHandler Me.DataGridView_Setting.RowsAdded, AddressOf DataGridViewCellReplacement.KeepCellsInPlace
         '
         'ManagedPanel_Events
         '
@@ -679,6 +680,7 @@ Partial Class EARLForIXSAVIO
         Me.DataGridView_ADC.RowHeadersVisible = False
         Me.DataGridView_ADC.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn1, Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn3})
         Me.DataGridView_ADC.Name = "DataGridView_ADC"
+        AddHandler Me.DataGridView_ADC.RowsAdded, AddressOf DataGridViewCellReplacement.KeepCellsInPlace
         '
         'Panel9
         '
