@@ -297,7 +297,7 @@ Partial Public Class EARLForIXSAVIO
         If ManagedPanel_Schedule.Visible = True Then
             Dim result As DialogResult = SaveIXSAVIOSchedule.ShowDialog()
             If result = DialogResult.OK Then
-                Dim FileLine As String() = New String(25) {}
+                Dim FileLine As String() = New String(24) {}
                 For rowcounter = 0 To 24
                     FileLine(rowcounter) = DataGridView_Schedule.Rows(rowcounter).Cells(1).Value + "," + DataGridView_Schedule.Rows(rowcounter).Cells(2).Value + "," + DataGridView_Schedule.Rows(rowcounter).Cells(3).Value
                 Next

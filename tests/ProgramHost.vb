@@ -12,6 +12,8 @@ Public Module ProgramHost
     Public ReadOnly Messages As New List(Of String)
     ''' <summary>What the next message boxes are answered with; OK once this is empty.</summary>
     Public ReadOnly Answers As New Queue(Of DialogResult)
+    ''' <summary>File names typed into the next file dialogs before OK; Nothing presses Cancel.</summary>
+    Public ReadOnly Files As New Queue(Of String)
 
     ''' <summary>Starts the program once, with the serial port given saved in its settings.</summary>
     Public Sub Start(Optional Port As String = "")
@@ -44,6 +46,15 @@ Public Module ProgramHost
                     Messages.Add(CStr(Field(Open, "msgbox_text")))
                     Open.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
                 End SyncLock
+            ElseIf Open.GetType().Name = "DialogForm" AndAlso Open.Visible AndAlso Files.Count > 0 Then
+                Dim Dialog As Object = Field(Open, "owner")
+                Dim Name As String = Files.Dequeue()
+                If Name Is Nothing Then
+                    CType(Field(Dialog, "cancelButton"), Button).PerformClick()
+                Else
+                    CType(Field(Dialog, "fileNameComboBox"), ComboBox).Text = Name
+                    CType(Field(Dialog, "openSaveButton"), Button).PerformClick()
+                End If
             End If
         Next
     End Sub
@@ -83,8 +94,13 @@ Public Module ProgramHost
         Return False
     End Function
 
+    ''' <summary>A field of Target, declared by its class or by a class it inherits.</summary>
     Public Function Field(Target As Object, Name As String) As Object
-        Return Target.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Target)
+        Dim Declaring As Type = Target.GetType()
+        While Declaring.GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) Is Nothing
+            Declaring = Declaring.BaseType
+        End While
+        Return Declaring.GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Target)
     End Function
 
     Public Function CallPrivate(Target As Object, Name As String, ParamArray Args() As Object) As Object
