@@ -308,8 +308,8 @@ Partial Public Class EARLForIXSAVIO
                 ' WriteEEPROMRequest is set only after the send succeeds. On success
                 ' ReadAndWriteToIXSAVIOImage stays False; it is restored only on failure.
                 If IXSAVIO_SendUSBWrite(0, 81, 0, 0, 100) Then
-                    Call WriteToConsole("Writing to device, Page 1 of 6", False)
-                    IXSAVIOReadWrite_Panel_Label.Text = "Writing to device, Page 1 of 6"
+                    Call WriteToConsole("Writing to device, Page 1 of 8", False)
+                    IXSAVIOReadWrite_Panel_Label.Text = "Writing to device, Page 1 of 8"
                     IXSAVIOReadWrite_Panel_Indicator.Visible = True
                     WriteEEPROMRequest = True
                 Else

@@ -29,7 +29,7 @@ Partial Public Class EARLForIXSAVIO
         My_Port1.BaudRate = 56000
         My_Port1.ReadBufferSize = 2097144
         My_Port1.ReadTimeout = 2000
-        My_Port1.Encoding = System.Text.Encoding.UTF8
+        My_Port1.Encoding = System.Text.Encoding.GetEncoding(28591)
 
         My_Port1.Open()
 
@@ -44,7 +44,7 @@ Partial Public Class EARLForIXSAVIO
                     ErrorVal = True
                 End If
                 Dim Message = My_Port1.ReadExisting
-                Dim ByteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(CType(Message, Char()), 0, Message.Length)
+                Dim ByteArray() As Byte = System.Text.Encoding.GetEncoding(28591).GetBytes(CType(Message, Char()), 0, Message.Length)
                 If Message.Length > 0 Then
 
                     ErrorCount = 0

@@ -26,7 +26,11 @@ Public Module ProgramHost
                     AddHandler Watcher.Tick, AddressOf AnswerDialogs
                     Watcher.Start()
                     MainWindow = Global._IXSAVIO_RTU.My.MyProject.Forms.EARLForIXSAVIO
-                    Application.Run(MainWindow)
+                    Try
+                        Application.Run(MainWindow)
+                    Catch ex As Exception
+                        IO.File.AppendAllText("/tmp/trace", ex.ToString() & vbLf)
+                    End Try
                 End Sub)
             UIThread.SetApartmentState(ApartmentState.STA)
             UIThread.IsBackground = True
@@ -39,6 +43,19 @@ Public Module ProgramHost
         End SyncLock
     End Sub
 
+    Private ReadOnly FirstSeen As New Dictionary(Of Form, Date)
+
+    ''' <summary>
+    ''' Mono's file dialog deadlocks when it closes while its file list is still being drawn in the
+    ''' background, so a file dialog is answered only after it has been open for a while, as a user does.
+    ''' </summary>
+    Private Function Settled(Dialog As Form) As Boolean
+        If Not FirstSeen.ContainsKey(Dialog) Then FirstSeen(Dialog) = Now
+        If Now < FirstSeen(Dialog).AddSeconds(1.5) Then Return False
+        FirstSeen.Remove(Dialog)
+        Return True
+    End Function
+
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
         For Each Open As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Open.GetType().Name = "MessageBoxForm" Then
@@ -46,7 +63,7 @@ Public Module ProgramHost
                     Messages.Add(CStr(Field(Open, "msgbox_text")))
                     Open.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
                 End SyncLock
-            ElseIf Open.GetType().Name = "DialogForm" AndAlso Open.Visible AndAlso Files.Count > 0 Then
+            ElseIf Open.GetType().Name = "DialogForm" AndAlso Open.Visible AndAlso Files.Count > 0 AndAlso Settled(Open) Then
                 Dim Dialog As Object = Field(Open, "owner")
                 Dim Name As String = Files.Dequeue()
                 If Name Is Nothing Then

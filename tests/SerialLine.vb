@@ -56,9 +56,12 @@ Public Module SerialLine
     ''' <summary>The program running, the panel answering on the port chosen, and the ping answered.</summary>
     Public Sub Connect()
         ProgramHost.Start()
+        Files.Clear()
         If Panel Is Nothing Then StartPanel()
         If Not OnUI(Function() MainWindow.My_Port1.IsOpen AndAlso MainWindow.My_Port1.PortName = PortName) Then ChoosePort()
         Assert.True(WaitFor(AddressOf Connected, 15))
+        'The program waits for one reply at a time: start just after a poll is answered, not while one is on the line
+        Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) = 5, 15))
     End Sub
 
     ''' <summary>Clicks a picture as a user does, through its Click event.</summary>
