@@ -26,11 +26,7 @@ Public Module ProgramHost
                     AddHandler Watcher.Tick, AddressOf AnswerDialogs
                     Watcher.Start()
                     MainWindow = Global._IXSAVIO_RTU.My.MyProject.Forms.EARLForIXSAVIO
-                    Try
-                        Application.Run(MainWindow)
-                    Catch ex As Exception
-                        IO.File.AppendAllText("/tmp/trace", ex.ToString() & vbLf)
-                    End Try
+                    Application.Run(MainWindow)
                 End Sub)
             UIThread.SetApartmentState(ApartmentState.STA)
             UIThread.IsBackground = True

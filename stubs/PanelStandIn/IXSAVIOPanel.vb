@@ -131,7 +131,7 @@ Public Class IXSAVIOPanel
         Dim Memory As Byte = Frame(1), Command As Byte = Frame(2)
         Dim Header() As Byte = Frame.Take(6).ToArray()
         Dim Address As Integer = Frame(3) * 256 + Frame(4)
-        Dim Count As Integer = Frame(5)
+        Dim Count As Integer = If(Frame.Length > 5, Frame(5), 0) 'the answer to the bootloader is 5 bytes
         Dim Acknowledge() As Byte = Framed(Header, {})
         Select Case Memory
             Case 0 'configuration EEPROM
