@@ -43,15 +43,6 @@ Public Class ImageTests
         Return OnUI(Function() CStr(MainWindow.DataGridView_Setting.Rows(6).Cells(2).Value))
     End Function
 
-    Private Sub EnterPasskey(Key As String)
-        Dim Dialog = OnUI(Function() Global._IXSAVIO_RTU.My.MyProject.Forms.SubmitPassword)
-        Assert.True(WaitFor(Function() Dialog.Visible))
-        OnUI(Sub()
-                 Dialog.TextBox1.Text = Key
-                 Dialog.Button_Submit.PerformClick()
-             End Sub)
-    End Sub
-
     Private Sub CloseImage()
         ImageMenu("Close")
         Assert.False(CBool(Field(MainWindow, "ReadAndWriteToIXSAVIOImage")))

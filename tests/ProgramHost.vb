@@ -120,6 +120,17 @@ Public Module ProgramHost
         Return Target.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Target, Args)
     End Function
 
+    ''' <summary>Types Key into the passkey dialog, once it shows with the main window hidden, and submits it.</summary>
+    Public Function EnterPasskey(Key As String) As SubmitPassword
+        Dim Dialog = OnUI(Function() Global._IXSAVIO_RTU.My.MyProject.Forms.SubmitPassword)
+        Assert.True(WaitFor(Function() Dialog.Visible And Not MainWindow.Visible))
+        OnUI(Sub()
+                 Dialog.TextBox1.Text = Key
+                 Dialog.Button_Submit.PerformClick()
+             End Sub)
+        Return Dialog
+    End Function
+
     ''' <summary>Clicks a menu button, as a user would, found by the name the program gave it.</summary>
     Public Sub ClickControl(Name As String)
         OnUI(Sub() CType(MainWindow.Controls.Find(Name, True).Single(), Button).PerformClick())

@@ -31,11 +31,6 @@ Public Class ScheduleTests
         Wait(1500)
     End Sub
 
-    ''' <summary>Waits until the panel holds what Condition asks and the program has its acknowledgement.</summary>
-    Private Function Written(Condition As Func(Of Boolean)) As Boolean
-        Return WaitFor(Function() Condition() And Not CBool(Field(MainWindow, "WaitingOnWriteReply")))
-    End Function
-
     <Fact>
     Public Sub ViewReadsTheTimersAndTheirTanks()
         Array.Copy(New Byte() {8, 7, 30, 9, 15, 1, 23, 5, 0, 45}, 0, Panel.EEPROM, Timers, 10)
@@ -78,12 +73,7 @@ Public Class ScheduleTests
         SetCell(3, 3, "01:20")
         OnUI(Sub() Grid().Rows(3).Cells(4).Value = "3")
         OnUI(Sub() MainWindow.Button_UpdateSchedule.PerformClick())
-        Dim Dialog = OnUI(Function() Global._IXSAVIO_RTU.My.MyProject.Forms.SubmitPassword)
-        Assert.True(WaitFor(Function() Dialog.Visible))
-        OnUI(Sub()
-                 Dialog.TextBox1.Text = "77"
-                 Dialog.Button_Submit.PerformClick()
-             End Sub)
+        EnterPasskey("77")
         Assert.True(Written(Function() Panel.EEPROM(Tanks + 3) = 3))
         Assert.Equal({11, 6, 10, 1, 20}, Panel.EEPROM.Skip(Timers + 15).Take(5).Select(Function(b) CInt(b)))
         View()

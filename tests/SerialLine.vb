@@ -64,6 +64,11 @@ Public Module SerialLine
         Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) = 5, 15))
     End Sub
 
+    ''' <summary>Waits until the panel holds what Condition asks and the program has its acknowledgement.</summary>
+    Public Function Written(Condition As Func(Of Boolean)) As Boolean
+        Return WaitFor(Function() Condition() And Not CBool(Field(MainWindow, "WaitingOnWriteReply")))
+    End Function
+
     ''' <summary>Clicks a picture as a user does, through its Click event.</summary>
     Public Sub ClickPicture(Picture As PictureBox)
         OnUI(Sub() CallPrivate(Picture, "OnClick", EventArgs.Empty))

@@ -44,24 +44,6 @@ Public Class SettingsTests
         OnUI(Sub() MainWindow.Button_Download_PreCheck.PerformClick())
     End Sub
 
-    ''' <summary>Waits until the panel holds what Condition asks and the program has its acknowledgement.</summary>
-    Private Function Written(Condition As Func(Of Boolean)) As Boolean
-        Return WaitFor(Function() Condition() And Not CBool(Field(MainWindow, "WaitingOnWriteReply")))
-    End Function
-
-    Private Function Passkey() As SubmitPassword
-        Dim Dialog = OnUI(Function() Global._IXSAVIO_RTU.My.MyProject.Forms.SubmitPassword)
-        Assert.True(WaitFor(Function() Dialog.Visible And Not MainWindow.Visible))
-        Return Dialog
-    End Function
-
-    Private Sub Enter(Dialog As SubmitPassword, Key As String)
-        OnUI(Sub()
-                 Dialog.TextBox1.Text = Key
-                 Dialog.Button_Submit.PerformClick()
-             End Sub)
-    End Sub
-
     <Fact>
     Public Sub DigitalInputIsReadChangedAndWrittenBack()
         Panel.EEPROM(2) = 7
@@ -103,24 +85,23 @@ Public Class SettingsTests
         Panel.EEPROM(2) = 7
         Read("I/O", "Digital", "Digital 1")
         SetCell(6, "55")
-        Update()
-        Dim Dialog = Passkey()
         Dim Seen As Integer = Messages.Count
-        Enter(Dialog, "abc")
+        Update()
+        Dim Dialog = EnterPasskey("abc")
         Assert.Equal("Invalid Passkey", WaitMessages(Seen + 1).Last())
         Assert.True(OnUI(Function() Dialog.Visible And Not MainWindow.Visible))
-        Enter(Dialog, "999")
+        EnterPasskey("999")
         Assert.Equal("Passkey entered does not allow rights to change settings", WaitMessages(Seen + 2).Last())
         Assert.True(WaitFor(Function() MainWindow.Visible And Not Dialog.Visible))
         Wait(500)
         Assert.Equal(7, Panel.EEPROM(2))
         Update()
-        Enter(Passkey(), "1234")
+        EnterPasskey("1234")
         Assert.True(Written(Function() Panel.EEPROM(2) = 55 And MainWindow.Visible))
         Panel.EEPROM(InputsPasskeyLevel) = 3
         SetCell(6, "56")
         Update()
-        Enter(Passkey(), CStr(SubmitPassword.MasterKey))
+        EnterPasskey(CStr(SubmitPassword.MasterKey))
         Assert.True(Written(Function() Panel.EEPROM(2) = 56 And MainWindow.Visible))
     End Sub
 
