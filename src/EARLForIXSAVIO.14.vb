@@ -295,7 +295,7 @@ Partial Public Class EARLForIXSAVIO
                     EEPROMReadBuffer(i) = CByte(0)
                 Next
                 'Erase the Production bits (5th message sent) to 0
-                For i = 0 To 24
+                For i = 0 To 4
                     EEPROMReadBuffer(403 + (i * 16)) = CByte(0)
                     EEPROMReadBuffer(404 + (i * 16)) = CByte(0)
                     EEPROMReadBuffer(405 + (i * 16)) = CByte(0)

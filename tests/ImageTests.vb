@@ -119,7 +119,7 @@ Public Class ImageTests
         Assert.Equal("IXSAVIO Image downloaded and System Rebooted", Messages.Last())
         Assert.True(Panel.Log.Any(Function(r) r(5) = 19))
         For Address As Integer = 0 To 767
-            Dim Production As Boolean = (Address >= 378 And Address <= 383) Or (Address >= 403 And (Address - 403) Mod 16 <= 2)
+            Dim Production As Boolean = (Address >= 378 And Address <= 383) Or (Address >= 403 And Address < 480 And (Address - 403) Mod 16 <= 2)
             Assert.Equal(If(Production, CByte(0), Bytes(Address)), Panel.EEPROM(Address))
         Next
         Assert.False(CBool(Field(MainWindow, "IXSAVIOImageAvailable")))
