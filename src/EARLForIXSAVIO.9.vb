@@ -711,46 +711,41 @@ Partial Public Class EARLForIXSAVIO
         ' 8 data bytes follow: year in 2 bytes, then month, day, hour, minute, second and weekday,
         ' at indices 6 to 13.
         bytestosend(5) = &H8
+        ' The time sent is one second ahead of the clock, carried into the minute and beyond.
+        Dim SendTime As Date = Now.AddSeconds(1)
 
         'YEAR
 
-        bytestosend(6) = Int((Now.Year - 2000) / 256)
+        bytestosend(6) = Int((SendTime.Year - 2000) / 256)
         ' Year is sent as years since 2000 in two bytes: 2024 gives 0 and 24. A year before 2000
         ' goes negative and the Byte conversion throws.
-        bytestosend(7) = Now.Year - 2000 - bytestosend(6) * 256
+        bytestosend(7) = SendTime.Year - 2000 - bytestosend(6) * 256
 
         'MONTH
 
-        bytestosend(8) = Now.Month
+        bytestosend(8) = SendTime.Month
 
         'DAY
 
-        bytestosend(9) = Now.Day
+        bytestosend(9) = SendTime.Day
 
         'HOUR
 
-        bytestosend(10) = Now.Hour
+        bytestosend(10) = SendTime.Hour
 
         'MINUTE
 
-        bytestosend(11) = Now.Minute
+        bytestosend(11) = SendTime.Minute
 
         'SECOND
 
-        bytestosend(12) = Now.Second
-        ' The second sent is one ahead of the clock. At 59 it becomes 0 with no carry into the
-        ' minute.
-        If bytestosend(12) < 59 Then
-            bytestosend(12) += 1
-        Else
-            bytestosend(12) = 0
-        End If
+        bytestosend(12) = SendTime.Second
 
 DayOfWeek:
 
         ' Enum names are culture independent, so this maps Monday to 1 through Sunday to 7. That
         ' differs from .NET's numbering, which starts at Sunday = 0.
-        Select Case Now.DayOfWeek.ToString
+        Select Case SendTime.DayOfWeek.ToString
             Case "Monday"
                 bytestosend(13) = 1
             Case "Tuesday"

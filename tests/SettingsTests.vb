@@ -187,6 +187,8 @@ Public Class SettingsTests
         Update()
         Assert.True(WaitFor(Function() Panel.Clock.Year = 2030 And Console().Substring(Sent).Contains("IXSAVIO Clock Updated")))
         Sent = Console().Length
+        'At second 59 the second sent, one ahead, carries into the minute
+        Assert.True(WaitFor(Function() Now.Second = 59 And Now.Millisecond < 500, 61))
         ClickMenu("Clock", "Sync Time")
         Assert.True(WaitFor(Function() Math.Abs((Panel.Clock - Now).TotalSeconds) < 5 And Console().Substring(Sent).Contains("IXSAVIO Clock Updated")))
     End Sub
