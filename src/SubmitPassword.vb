@@ -6,8 +6,6 @@ Public Class SubmitPassword
     Public Passkey_Low, Passkey_Medium, Passkey_High As Integer
 
     Public Passkey_RequestInfo As Boolean = False
-    'The program's only key: it passes any passkey level and is the console's development key
-    Public Const MasterKey As UInt16 = 10178
     Public Sub GetPasskeyFromIXSAVIO(USBDataBytes() As Byte)
         Passkey_Low = USBDataBytes(6) * 256 + USBDataBytes(7)
         Passkey_Medium = USBDataBytes(8) * 256 + USBDataBytes(9)
@@ -34,7 +32,7 @@ Public Class SubmitPassword
         If ((Passkey_Expected = 1) And Passkey_Entered = Passkey_Low) Or
             (Passkey_Expected = 2 And Passkey_Entered = Passkey_Medium) Or
             (Passkey_Expected = 3 And Passkey_Entered = Passkey_High) Or
-            Passkey_Entered = MasterKey Then 'Master key
+            CStr(Passkey_Entered) = My.Settings.MasterKey Then 'Master key: none unless the setting holds one
 
             If EARLForIXSAVIO.SubmitSchedule = True Then
                 EARLForIXSAVIO.UpdateSchedule()

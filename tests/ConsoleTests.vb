@@ -21,13 +21,15 @@ Public Class ConsoleTests
     <Fact>
     Public Sub OnlyTheMasterKeyShowsTheFrameBytes()
         Assert.True(OnUI(Function() Console.Visible And Basic.Visible))
-        For Each Wrong In {"1234", ""}
+        SetMasterKey("")
+        For Each Wrong In {"1234", "", "10178", "0"}
             Messages.Clear()
             SubmitKey(Wrong)
             Assert.Equal({"Invalid Development Key"}, WaitMessages(1))
             Assert.False(Console.AdvancedConsoleShowBytes)
         Next
-        SubmitKey("10178")
+        SetMasterKey("4321")
+        SubmitKey("4321")
         Assert.True(Console.AdvancedConsoleShowBytes)
         Assert.True(WaitFor(Function() Console.RichTextBox1.Text.Contains("(TX) 100 0 80 0 2 1 69 75 79") And Console.RichTextBox1.Text.Contains("(RX) 100 0 80 0 2 1 "), 15))
     End Sub
@@ -39,7 +41,8 @@ Public Class ConsoleTests
         ClickMenu("Setup", "Reset Keys")
         Assert.Equal({"Invalid Application Rights"}, WaitMessages(1))
         Assert.Equal(9, Panel.EEPROM(384))
-        SubmitKey("10178")
+        SetMasterKey("4321")
+        SubmitKey("4321")
         ClickMenu("Setup", "Reset Keys")
         Assert.True(WaitFor(Function() Panel.EEPROM.Skip(384).Take(15).SequenceEqual(New Byte() {4, 210, 22, 46, 16, 50, 0, 0, 0, 0, 0, 2, 2, 2, 3})))
         Assert.Contains("Security Settings Reset To Factory Default", WaitMessages(2))

@@ -120,6 +120,11 @@ Public Module ProgramHost
         Return Target.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Target, Args)
     End Function
 
+    ''' <summary>The master key that the program's settings hold; empty, there is none.</summary>
+    Public Sub SetMasterKey(Key As String)
+        Global._IXSAVIO_RTU.My.MySettings.Default("MasterKey") = Key
+    End Sub
+
     ''' <summary>Types Key into the passkey dialog, once it shows with the main window hidden, and submits it.</summary>
     Public Function EnterPasskey(Key As String) As SubmitPassword
         Dim Dialog = OnUI(Function() Global._IXSAVIO_RTU.My.MyProject.Forms.SubmitPassword)

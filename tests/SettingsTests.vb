@@ -100,8 +100,16 @@ Public Class SettingsTests
         Assert.True(Written(Function() Panel.EEPROM(2) = 55 And MainWindow.Visible))
         Panel.EEPROM(InputsPasskeyLevel) = 3
         SetCell(6, "56")
+        SetMasterKey("")
         Update()
-        EnterPasskey(CStr(SubmitPassword.MasterKey))
+        EnterPasskey("10178")
+        Assert.Equal("Passkey entered does not allow rights to change settings", WaitMessages(Seen + 3).Last())
+        Assert.True(WaitFor(Function() MainWindow.Visible And Not Dialog.Visible))
+        Wait(500)
+        Assert.Equal(55, Panel.EEPROM(2))
+        SetMasterKey("4321")
+        Update()
+        EnterPasskey("4321")
         Assert.True(Written(Function() Panel.EEPROM(2) = 56 And MainWindow.Visible))
     End Sub
 
