@@ -330,7 +330,7 @@ Partial Public Class EARLForIXSAVIO
     Private Sub Sendfirmwareline(ByRef LineNumber As UInt16)
 
         'SEND FIRMWARE UPDATE MULTIPLE LINES VERSION
-        'LIMITED BY DATA ARRAY TO 1024 BYTES BUFFER
+        'DATA ARRAY HOLDS MAX_LINES LINES OF UP TO 255 DATA BYTES
         'DOES NOT SUPPORT UPDATE OF 24BITS HIGH ADDRESS (FIRMWARE IS <64kbytes, only lower 16bits used)
 
 
@@ -361,8 +361,8 @@ Partial Public Class EARLForIXSAVIO
         'SET NEXT LINE AFTER LAST LINE TO BE LOADED
         FirmwareLineLoading += (LinesToSend - 1)  'ZERO BASED
 
-        'DEFINE DATA ARRAY
-        Dim ByteArray(1024) As Byte
+        'DEFINE DATA ARRAY: LENGTH, THEN ADDRESS, LENGTH AND DATA OF EACH LINE, THEN 0x0D
+        Dim ByteArray(2 + MAX_LINES * (5 + 255)) As Byte
 
         'HOLD DATA LENGTH IN BYTES AND POINTERS FOR WRITE ROUTINE
         Dim DataLengthoToWrite As Object
@@ -433,6 +433,8 @@ Partial Public Class EARLForIXSAVIO
                 Case Else
                     'UNSUPPORTED RECORD TYPE FOUND - IF CHECKSUM FAILED NOT A VALID LINE
                     bValidLine = False
+                    'SKIPPED, BUT COUNTS AS LOADED SO THE NEXT LINE FOLLOWS
+                    LinesLoaded += 1
             End Select
 
 

@@ -15,9 +15,9 @@ Public Class FirmwareTests
         ClickMenu("IXSAVIO", "Manual")
     End Sub
 
-    ''' <summary>An Intel HEX data record with its checksum.</summary>
-    Private Shared Function Record(Address As Integer, Data() As Byte) As String
-        Dim Bytes = {CByte(Data.Length), CByte(Address \ 256), CByte(Address Mod 256), CByte(0)}.Concat(Data).ToArray()
+    ''' <summary>An Intel HEX record (a data record unless Type says otherwise) with its checksum.</summary>
+    Private Shared Function Record(Address As Integer, Data() As Byte, Optional Type As Byte = 0) As String
+        Dim Bytes = {CByte(Data.Length), CByte(Address \ 256), CByte(Address Mod 256), Type}.Concat(Data).ToArray()
         Return ":" & String.Concat(Bytes.Select(Function(b) b.ToString("X2"))) & ((256 - Bytes.Sum(Function(b) CInt(b)) Mod 256) Mod 256).ToString("X2")
     End Function
 
@@ -63,6 +63,20 @@ Public Class FirmwareTests
         Assert.Equal("No File Selected", OnUI(Function() MainWindow.Label_FirmwareFile.Text))
         Assert.True(Panel.FirmwarePackets.Count >= 2)
         Dim Sent = Lines.SelectMany(Function(l) Enumerable.Range(0, 16).Select(Function(b) Convert.ToByte(l.Substring(9 + b * 2, 2), 16)))
+        Assert.Equal(Sent, Panel.Firmware.SelectMany(Function(p) p.Value))
+        StartPanel()
+    End Sub
+
+    <Fact>
+    Public Sub LongRecordsAndARecordOfAnotherTypeGoWhole()
+        'Forty 32-byte lines fill a packet; a start address record (type 5) among them is skipped
+        Dim Lines = Enumerable.Range(0, 45).Select(Function(i) Record(i * 32, Enumerable.Range(0, 32).Select(Function(b) CByte((i + b * 3) Mod 256)).ToArray())).ToList()
+        Lines.Insert(3, Record(0, {0, 0, 2, 0}, 5))
+        SelectFile(Lines.Concat({":00000001FF", ";PIC24HJ128GP510A", ";Built"}))
+        StartPanel(Bootloader:=True)
+        OnUI(Sub() MainWindow.Button_Start.PerformClick())
+        Assert.True(WaitFor(Function() Not Panel.Bootloader And MainWindow.Panel1_SideBarApp.Visible, 30))
+        Dim Sent = Lines.Where(Function(l) l.Substring(7, 2) = "00").SelectMany(Function(l) Enumerable.Range(0, 32).Select(Function(b) Convert.ToByte(l.Substring(9 + b * 2, 2), 16)))
         Assert.Equal(Sent, Panel.Firmware.SelectMany(Function(p) p.Value))
         StartPanel()
     End Sub
