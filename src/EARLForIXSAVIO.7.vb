@@ -175,7 +175,11 @@ Partial Public Class EARLForIXSAVIO
     End Sub
 
     Private Sub BW_ExportToFile_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BW_ExportToFile.RunWorkerCompleted
-        MsgBox("File Export Completed")
+        If e.Error Is Nothing Then
+            MsgBox("File Export Completed")
+        Else
+            MsgBox("File Export Failed" & Environment.NewLine & e.Error.Message)
+        End If
     End Sub
 
 End Class

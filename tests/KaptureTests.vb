@@ -119,6 +119,18 @@ Public Class KaptureTests
         'Wait for the next poll and its answer, so that no poll of the panel that went is on the line
         Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) < 3, 15))
         Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) = 5, 15))
+
+        'A record the export cannot write (a state with no name) is reported, not a completed export
+        Panel.Log.Add({26, 12, 4, 0, 0, 19, 0, 200})
+        Answers.Enqueue(DialogResult.Yes)
+        Files.Enqueue(Saved)
+        Seen = Messages.Count
+        ClickMenu("Kapture", "Download All")
+        Assert.True(WaitFor(Function() Messages.Count > Seen + 1, 60))
+        Assert.StartsWith("File Export Failed", Messages.Last())
+        File.Delete(Saved)
+        Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) < 3, 15))
+        Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) = 5, 15))
     End Sub
 
     <Fact>
