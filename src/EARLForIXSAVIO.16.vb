@@ -15,8 +15,8 @@ Partial Public Class EARLForIXSAVIO
             endRecordNumberToDownload = Convert.ToByte(TextBox3.Text)
         Catch exp As Exception
             ' Convert throws on empty, non-numeric, negative or overflowing text (TextBox3 above
-            ' 255), so both values fall back to the first block.
-            startRecordNumberToDownload = 24
+            ' 255). An unreadable start falls back to the first block; a readable one is kept.
+            If Not UInt32.TryParse(TextBox1.Text, startRecordNumberToDownload) Then startRecordNumberToDownload = 24
             endRecordNumberToDownload = 25
         End Try
 

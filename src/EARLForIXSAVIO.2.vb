@@ -88,7 +88,7 @@ Partial Public Class EARLForIXSAVIO
                             .Padding = New Padding(0, 0, 0, 0),
                             .Location = New Point(50, 0),
                             .Height = 2,
-                            .Width = SubMenu.Width - 100
+                            .Width = If(SubMenu, ParentContainer).Width - 100
                         }
 
                         Divider.Controls.Add(BorderSub)

@@ -165,6 +165,7 @@ Partial Public Class EARLForIXSAVIO
                     ConnectedRequest = False
                     Stop_TXAnalogues()
                     InitialiseSettingsPage()
+                    If Not IsNothing(lastSelectedSubMenu) Then lastSelectedSubMenu.BackColor = SubPanelBackColor
                     PictureBox2.Image = My.Resources.Modbus
                     SwitchPage(7)
                 Case "APP_OEM Setup"
