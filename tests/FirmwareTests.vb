@@ -21,8 +21,13 @@ Public Class FirmwareTests
         Return ":" & String.Concat(Bytes.Select(Function(b) b.ToString("X2"))) & ((256 - Bytes.Sum(Function(b) CInt(b)) Mod 256) Mod 256).ToString("X2")
     End Function
 
-    Private Function DataLines(Count As Integer) As String()
-        Return Enumerable.Range(0, Count).Select(Function(i) Record(i * 16, Enumerable.Range(0, 16).Select(Function(b) CByte((i * 16 + b * 5) Mod 256)).ToArray())).ToArray()
+    Private Function DataLines(Count As Integer, Optional Length As Integer = 16) As String()
+        Return Enumerable.Range(0, Count).Select(Function(i) Record(i * Length, Enumerable.Range(0, Length).Select(Function(b) CByte((i * Length + b * 5) Mod 256)).ToArray())).ToArray()
+    End Function
+
+    ''' <summary>The data bytes of the data records among Lines, in order.</summary>
+    Private Shared Function DataBytes(Lines As IEnumerable(Of String)) As IEnumerable(Of Byte)
+        Return Lines.Where(Function(l) l.Substring(7, 2) = "00").SelectMany(Function(l) Enumerable.Range(0, Convert.ToInt32(l.Substring(1, 2), 16)).Select(Function(b) Convert.ToByte(l.Substring(9 + b * 2, 2), 16)))
     End Function
 
     Private Sub SelectFile(Lines As IEnumerable(Of String))
@@ -62,22 +67,20 @@ Public Class FirmwareTests
         Assert.True(WaitFor(Function() Not Panel.Bootloader And MainWindow.Panel1_SideBarApp.Visible, 30))
         Assert.Equal("No File Selected", OnUI(Function() MainWindow.Label_FirmwareFile.Text))
         Assert.True(Panel.FirmwarePackets.Count >= 2)
-        Dim Sent = Lines.SelectMany(Function(l) Enumerable.Range(0, 16).Select(Function(b) Convert.ToByte(l.Substring(9 + b * 2, 2), 16)))
-        Assert.Equal(Sent, Panel.Firmware.SelectMany(Function(p) p.Value))
+        Assert.Equal(DataBytes(Lines), Panel.Firmware.SelectMany(Function(p) p.Value))
         StartPanel()
     End Sub
 
     <Fact>
     Public Sub LongRecordsAndARecordOfAnotherTypeGoWhole()
         'Forty 32-byte lines fill a packet; a start address record (type 5) among them is skipped
-        Dim Lines = Enumerable.Range(0, 45).Select(Function(i) Record(i * 32, Enumerable.Range(0, 32).Select(Function(b) CByte((i + b * 3) Mod 256)).ToArray())).ToList()
+        Dim Lines = DataLines(45, 32).ToList()
         Lines.Insert(3, Record(0, {0, 0, 2, 0}, 5))
         SelectFile(Lines.Concat({":00000001FF", ";PIC24HJ128GP510A", ";Built"}))
         StartPanel(Bootloader:=True)
         OnUI(Sub() MainWindow.Button_Start.PerformClick())
         Assert.True(WaitFor(Function() Not Panel.Bootloader And MainWindow.Panel1_SideBarApp.Visible, 30))
-        Dim Sent = Lines.Where(Function(l) l.Substring(7, 2) = "00").SelectMany(Function(l) Enumerable.Range(0, 32).Select(Function(b) Convert.ToByte(l.Substring(9 + b * 2, 2), 16)))
-        Assert.Equal(Sent, Panel.Firmware.SelectMany(Function(p) p.Value))
+        Assert.Equal(DataBytes(Lines), Panel.Firmware.SelectMany(Function(p) p.Value))
         StartPanel()
     End Sub
 End Class

@@ -13,7 +13,11 @@ Public Class KaptureTests
         For Each Record In Records
             Panel.Log.Add({CByte(Record(0)), CByte(Record(1)), CByte(Record(2)), CByte(Record(3)), CByte(Record(4)), CByte(Record(5)), CByte(Record(6) \ 256), CByte(Record(6) Mod 256)})
         Next
-        'Wait for the next poll and its answer, so that no poll of the panel that went is on the line
+        NextPollAnswered()
+    End Sub
+
+    ''' <summary>Waits for the next poll and its answer, so that no poll of the panel that went is on the line.</summary>
+    Private Sub NextPollAnswered()
         Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) < 3, 15))
         Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) = 5, 15))
     End Sub
@@ -116,9 +120,7 @@ Public Class KaptureTests
         File.Delete(Saved)
         Assert.True(OnUI(Function() MainWindow.My_Port1.BaudRate = 9600 And MainWindow.Timer_10ms.Enabled And MainWindow.Timer_1s.Enabled))
         Panel.EEPROM(2) = 12
-        'Wait for the next poll and its answer, so that no poll of the panel that went is on the line
-        Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) < 3, 15))
-        Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) = 5, 15))
+        NextPollAnswered()
 
         'A record the export cannot write (a state with no name) is reported, not a completed export
         Panel.Log.Add({26, 12, 4, 0, 0, 19, 0, 200})
@@ -129,8 +131,7 @@ Public Class KaptureTests
         Assert.True(WaitFor(Function() Messages.Count > Seen + 1, 60))
         Assert.StartsWith("File Export Failed", Messages.Last())
         File.Delete(Saved)
-        Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) < 3, 15))
-        Assert.True(WaitFor(Function() CInt(Field(MainWindow, "pingfeedback")) = 5, 15))
+        NextPollAnswered()
     End Sub
 
     <Fact>
