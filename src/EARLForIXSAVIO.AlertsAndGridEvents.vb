@@ -1,8 +1,5 @@
 Option Explicit On
 
-Imports System.Windows.Forms.ToolStripMenuItem
-
-
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form
 

@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports System.IO
-Imports System.IO.Ports
 
 
 Partial Public Class EARLForIXSAVIO

@@ -1,13 +1,3 @@
-#Region " Imports "
-
-Imports System.IO.Ports
-Imports System.Threading
-Imports EarlUtility
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement.ProgressBar
-Imports System.Deployment.Internal
-
-#End Region ' Imports
-
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form
 

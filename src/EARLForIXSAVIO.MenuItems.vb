@@ -1,15 +1,4 @@
-Imports System.CodeDom.Compiler
-Imports System.Data.SqlClient
-Imports System.Diagnostics.Eventing
-Imports System.IO
-Imports System.IO.Compression
-Imports System.IO.Ports
-Imports System.Net.NetworkInformation
 Imports System.Text.RegularExpressions
-Imports System.Threading
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement.Window
-Imports System.Xml.XPath
-Imports AxAcroPDFLib
 
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form

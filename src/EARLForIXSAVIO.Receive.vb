@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.IO.Ports
-Imports System.Security.Cryptography
 Imports System.Threading
 
 Partial Public Class EARLForIXSAVIO

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.IO.Ports
-Imports System.ComponentModel
-Imports System.Runtime.CompilerServices
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form
 

@@ -1,7 +1,3 @@
-Imports System.Convert
-Imports System.Text
-
-
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form
 

@@ -1,8 +1,3 @@
-Imports System.ComponentModel
-Imports System.IO.Ports
-Imports System.Threading
-Imports System.Drawing.Printing
-
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form
 
