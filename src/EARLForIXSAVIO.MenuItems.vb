@@ -109,8 +109,6 @@ Partial Public Class EARLForIXSAVIO
                     Case Is = "Reboot"
                         If ReadAndWriteToIXSAVIOImage = False Then
                             Dim ConnectedRequestCache As Boolean
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
                             ' ConnectedRequest is held False while the command is sent, then put
                             ' back to its earlier value whether the send worked or not.
                             ConnectedRequestCache = ConnectedRequest
@@ -118,13 +116,9 @@ Partial Public Class EARLForIXSAVIO
                             ' Reboot and both Factory Reset entries send the same command shape
                             ' and differ only in the fourth argument: 9 here, 10 for a reset.
                             If IXSAVIO_SendUSBRead(3, 0, 0, 9, 0) = True Then
-                                FeedbackText = "System Reboot Request Sent OK"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("System Reboot Request Sent OK", False)
                             Else
-                                FeedbackText = "System Reboot Request Failed to Send"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("System Reboot Request Failed to Send", False)
                             End If
                             ConnectedRequest = ConnectedRequestCache
                         End If
@@ -134,21 +128,15 @@ Partial Public Class EARLForIXSAVIO
                             ' box leaves the unit untouched.
                             If MsgBox("Perform Factory Reset?", MsgBoxStyle.OkCancel, "IXSAVIO Factory Reset") = vbOK Then
                                 Dim ConnectedRequestCache As Boolean
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
                                 ConnectedRequestCache = ConnectedRequest
                                 ConnectedRequest = False
                                 ' This Factory Reset and the one under Setup send the identical
                                 ' command; only the Setup one also reports the result in a message
                                 ' box. Change both together.
                                 If IXSAVIO_SendUSBRead(3, 0, 0, 10, 0) = True Then
-                                    FeedbackText = "System Reset Request Sent OK"
-                                    StartMsgBox = False
-                                    WriteToConsole(FeedbackText, StartMsgBox)
+                                    WriteToConsole("System Reset Request Sent OK", False)
                                 Else
-                                    FeedbackText = "System Reset Request Failed to Send"
-                                    StartMsgBox = False
-                                    WriteToConsole(FeedbackText, StartMsgBox)
+                                    WriteToConsole("System Reset Request Failed to Send", False)
                                 End If
                                 ConnectedRequest = ConnectedRequestCache
                             End If
@@ -225,19 +213,11 @@ Partial Public Class EARLForIXSAVIO
                             ' Sync Time shows the OK or Fail clock picture on page 7 in both
                             ' outcomes. The result is also written to the console.
                             If IXSAVIO_SendUSBDateTime() = True Then
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
-                                FeedbackText = "System Requested Send System Time Sent OK"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("System Requested Send System Time Sent OK", False)
                                 PictureBox2.Image = My.Resources.Clock_Update_OK
                                 SwitchPage(7)
                             Else
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
-                                FeedbackText = "System Requested Send System Time Failed to Send"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("System Requested Send System Time Failed to Send", False)
                                 PictureBox2.Image = My.Resources.Clock_Update_Fail
                                 SwitchPage(7)
                             End If
@@ -260,19 +240,11 @@ Partial Public Class EARLForIXSAVIO
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SCHEDULE / 256), EEPROM_SCHEDULE - Int(EEPROM_SCHEDULE / 256) * 256, 125) = True Then
 
                             SwitchPage(3) 'Get Page from Properties
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "System Requested Schedule Data sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("System Requested Schedule Data sent OK", False)
                         Else
                             PictureBox2.Image = My.Resources.Schedule_Fail
                             SwitchPage(7)
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "System Requested Schedule Data Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("System Requested Schedule Data Failed to Send", False)
                         End If
                     Case Is = "Set Defaults"
                         ' Set Defaults calls Button_DownloadSchedule_PreCheck_Click directly with
@@ -297,11 +269,7 @@ Partial Public Class EARLForIXSAVIO
                         ' and the message text. Each reads 16 and rebuilds the service reminder
                         ' sub-menu before page 2 opens.
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SERVICEREMINDERS1 / 256), EEPROM_SERVICEREMINDERS1 - Int(EEPROM_SERVICEREMINDERS1 / 256) * 256, 16) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 1 Settings Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 1 Settings Sent OK", False)
                             CreateSideAppAccordiansSubOnly(Panel_IOSelectorSub, MainPanelBackColor, MainPanelBackColor, SubPanelBackColor, True, IXSAVIO_ServiceReminders, ContentAlignment.MiddleLeft, True, "Select...")
 
                             DataGridView_Setting.Rows.Clear()
@@ -311,21 +279,13 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2)
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 1 Settings Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 1 Settings Failed to Send", False)
                             PictureBox2.Image = My.Resources.Reminders_Fail
                             SwitchPage(7)
                         End If
                     Case Is = "Reminder 2"
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SERVICEREMINDERS2 / 256), EEPROM_SERVICEREMINDERS2 - Int(EEPROM_SERVICEREMINDERS2 / 256) * 256, 16) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 2 Settings Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 2 Settings Sent OK", False)
                             CreateSideAppAccordiansSubOnly(Panel_IOSelectorSub, MainPanelBackColor, MainPanelBackColor, SubPanelBackColor, True, IXSAVIO_ServiceReminders, ContentAlignment.MiddleLeft, True, "Select...")
 
                             DataGridView_Setting.Rows.Clear()
@@ -335,21 +295,13 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2)
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 2 Settings Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 2 Settings Failed to Send", False)
                             PictureBox2.Image = My.Resources.Reminders_Fail
                             SwitchPage(7)
                         End If
                     Case Is = "Reminder 3"
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SERVICEREMINDERS3 / 256), EEPROM_SERVICEREMINDERS3 - Int(EEPROM_SERVICEREMINDERS3 / 256) * 256, 16) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 3 Settings Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 3 Settings Sent OK", False)
 
                             CreateSideAppAccordiansSubOnly(Panel_IOSelectorSub, MainPanelBackColor, MainPanelBackColor, SubPanelBackColor, True, IXSAVIO_ServiceReminders, ContentAlignment.MiddleLeft, True, "Select...")
 
@@ -359,22 +311,14 @@ Partial Public Class EARLForIXSAVIO
                             Label_IOSelected.Text = "Reminder 3 Settings"
                             SwitchPage(2)
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 3 Settings Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 3 Settings Failed to Send", False)
                             PictureBox2.Image = My.Resources.Reminders_Fail
                             SwitchPage(7)
                         End If
 
                     Case Is = "Reminder 4"
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SERVICEREMINDERS4 / 256), EEPROM_SERVICEREMINDERS4 - Int(EEPROM_SERVICEREMINDERS4 / 256) * 256, 16) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 4 Settings Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 4 Settings Sent OK", False)
                             CreateSideAppAccordiansSubOnly(Panel_IOSelectorSub, MainPanelBackColor, MainPanelBackColor, SubPanelBackColor, True, IXSAVIO_ServiceReminders, ContentAlignment.MiddleLeft, True, "Select...")
 
                             DataGridView_Setting.Rows.Clear()
@@ -385,21 +329,13 @@ Partial Public Class EARLForIXSAVIO
                             SwitchPage(2)
 
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 4 Settings Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 4 Settings Failed to Send", False)
                             PictureBox2.Image = My.Resources.Reminders_Fail
                             SwitchPage(7)
                         End If
                     Case Is = "Reminder 5"
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SERVICEREMINDERS5 / 256), EEPROM_SERVICEREMINDERS5 - Int(EEPROM_SERVICEREMINDERS5 / 256) * 256, 16) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 5 Settings Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 5 Settings Sent OK", False)
                             CreateSideAppAccordiansSubOnly(Panel_IOSelectorSub, MainPanelBackColor, MainPanelBackColor, SubPanelBackColor, True, IXSAVIO_ServiceReminders, ContentAlignment.MiddleLeft, True, "Select...")
 
                             DataGridView_Setting.Rows.Clear()
@@ -408,11 +344,7 @@ Partial Public Class EARLForIXSAVIO
                             Label_IOSelected.Text = "Reminder 5 Settings"
                             SwitchPage(2)
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Reminder 5 Settings Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Reminder 5 Settings Failed to Send", False)
                             PictureBox2.Image = My.Resources.Reminders_Fail
                             SwitchPage(7)
                         End If
@@ -501,11 +433,7 @@ Partial Public Class EARLForIXSAVIO
                         ' Kapture Time reads 2 at EEPROM_LOGGINGTIME. On failure it shows
                         ' Not_Available rather than Log_Fail.
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_LOGGINGTIME / 256), EEPROM_LOGGINGTIME - Int(EEPROM_LOGGINGTIME / 256) * 256, 2) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Requesting Kapture Logging Time Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Requesting Kapture Logging Time Sent OK", False)
 
                             Label_IOSelected.Text = "Kapture Logging Time"
 
@@ -580,11 +508,7 @@ Partial Public Class EARLForIXSAVIO
                         ' before page 2. They differ in address, size and text.
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_OUTPUTS / 256), EEPROM_OUTPUTS - Int(EEPROM_OUTPUTS / 256) * 256, 2) = True Then
 
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Output Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Output Setting Sent OK", False)
 
                             Label_IOSelected.Text = "General Output Configuration Settings"
 
@@ -595,11 +519,7 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2) 'Switch to the Page holding the DGV
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Output Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Output Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.IO_Fail
                             SwitchPage(7)
                         End If
@@ -608,11 +528,7 @@ Partial Public Class EARLForIXSAVIO
 
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_RELAYCONFIGURATION / 256), EEPROM_RELAYCONFIGURATION - Int(EEPROM_RELAYCONFIGURATION / 256) * 256, 2) = True Then
 
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Relay Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Relay Setting Sent OK", False)
 
                             Label_IOSelected.Text = "Relay Configuration Settings"
 
@@ -623,11 +539,7 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2) 'Switch to the Page holding the DGV
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Relay Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Relay Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.IO_Fail
                             SwitchPage(7)
                         End If
@@ -636,11 +548,7 @@ Partial Public Class EARLForIXSAVIO
 
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_VALVES / 256), EEPROM_VALVES - Int(EEPROM_VALVES / 256) * 256, 3) = True Then
 
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Valve Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Valve Setting Sent OK", False)
 
                             Label_IOSelected.Text = "Motorised Valve Configuration Settings"
 
@@ -651,11 +559,7 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2) 'Switch to the Page holding the DGV
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Valve Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Valve Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.IO_Fail
                             SwitchPage(7)
                         End If
@@ -664,11 +568,7 @@ Partial Public Class EARLForIXSAVIO
 
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_MANIFOLD / 256), EEPROM_MANIFOLD - Int(EEPROM_MANIFOLD / 256) * 256, 18) = True Then
 
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Manifold Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Manifold Setting Sent OK", False)
 
                             Label_IOSelected.Text = "Manifold Configuration Settings"
 
@@ -679,11 +579,7 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2) 'Switch to the Page holding the DGV
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for VaManifoldlve Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for VaManifoldlve Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.IO_Fail
                             SwitchPage(7)
                         End If
@@ -692,11 +588,7 @@ Partial Public Class EARLForIXSAVIO
 
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_TEMPERATURE / 256), EEPROM_TEMPERATURE - Int(EEPROM_TEMPERATURE / 256) * 256, 8) = True Then
 
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Temperature Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Temperature Setting Sent OK", False)
 
                             Label_IOSelected.Text = "Temperature Configuration Settings"
 
@@ -707,11 +599,7 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2) 'Switch to the Page holding the DGV
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Temperature Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Temperature Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.IO_Fail
                             SwitchPage(7)
                         End If
@@ -737,18 +625,10 @@ Partial Public Class EARLForIXSAVIO
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_MODBUS / 256), EEPROM_MODBUS - Int(EEPROM_MODBUS / 256) * 256, 4) = True Then
                             Label_IOSelected.Text = "Comms Settings"
                             DataGridView_Setting.Visible = True
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Comms Request Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Comms Request Sent OK", False)
                             SwitchPage(2) 'Get Page from Properties
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Comms Request Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Comms Request Failed to Send", False)
                             PictureBox2.Image = My.Resources.Modbus_Fail
                             SwitchPage(7)
                         End If
@@ -762,11 +642,7 @@ Partial Public Class EARLForIXSAVIO
                         ' System reads 1 at EEPROM_SYSTEM, while Security reads 15 at
                         ' EEPROM_SECURITY.
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SYSTEM / 256), EEPROM_SYSTEM - Int(EEPROM_SYSTEM / 256) * 256, 1) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for System Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for System Setting Sent OK", False)
 
                             Label_IOSelected.Text = "System Setup"
 
@@ -778,22 +654,14 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2)
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for System Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for System Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.Settings_Fail
                             SwitchPage(7)
                         End If
 
                     Case Is = "Security"
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SECURITY / 256), EEPROM_SECURITY - Int(EEPROM_SECURITY / 256) * 256, 15) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Security Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Security Setting Sent OK", False)
 
                             Label_IOSelected.Text = "Security Setup"
 
@@ -805,11 +673,7 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2)
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Security Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Security Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.Settings_Fail
                             SwitchPage(7)
                         End If
@@ -840,18 +704,10 @@ Partial Public Class EARLForIXSAVIO
 
                             'Send Back to Kontrol without Decrypting
                             If IXSAVIO_SendUSBWrite(0, 81, Int(EEPROM_SECURITY / 256), EEPROM_SECURITY - Int(EEPROM_SECURITY / 256) * 256, 15) = True Then
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
-                                FeedbackText = "Configuration Data Sent OK"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("Configuration Data Sent OK", False)
                                 MsgBox("Security Settings Reset To Factory Default", vbInformation, "IXSAVIO Passkey Reset")
                             Else
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
-                                FeedbackText = "Configuration Data Failed to Send"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("Configuration Data Failed to Send", False)
                                 MsgBox("Security Settings Failed To Reset", vbInformation, "IXSAVIO Passkey Reset")
                             End If
                         Else
@@ -863,20 +719,14 @@ Partial Public Class EARLForIXSAVIO
                         If ReadAndWriteToIXSAVIOImage = False Then
                             If MsgBox("Perform Factory Reset?", MsgBoxStyle.OkCancel, "IXSAVIO Factory Reset") = vbOK Then
                                 Dim ConnectedRequestCache As Boolean
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
                                 ConnectedRequestCache = ConnectedRequest
                                 ConnectedRequest = False
 
                                 If IXSAVIO_SendUSBRead(3, 0, 0, 10, 0) = True Then
-                                    FeedbackText = "System Reset Request Sent OK"
-                                    StartMsgBox = False
-                                    WriteToConsole(FeedbackText, StartMsgBox)
+                                    WriteToConsole("System Reset Request Sent OK", False)
                                     MsgBox("IXSAVIO Settings Reset to Factory Default", vbInformation, "IXSAVIO Factory Reset")
                                 Else
-                                    FeedbackText = "System Reset Request Failed to Send"
-                                    StartMsgBox = False
-                                    WriteToConsole(FeedbackText, StartMsgBox)
+                                    WriteToConsole("System Reset Request Failed to Send", False)
                                     MsgBox("IXSAVIO Settings Failed to Reset", vbInformation, "IXSAVIO Factory Reset")
                                 End If
                                 ConnectedRequest = ConnectedRequestCache
@@ -888,11 +738,7 @@ Partial Public Class EARLForIXSAVIO
                         ' Duty Timers reads 3, and ICM 2.0 and Motor Drive read 10 each. All
                         ' failures here show Settings_Fail.
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_DUTYCLETIMERS / 256), EEPROM_DUTYCLETIMERS - Int(EEPROM_DUTYCLETIMERS / 256) * 256, 3) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Duty Timers Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Duty Timers Setting Sent OK", False)
 
                             Label_IOSelected.Text = "Duty Timers Setup"
 
@@ -905,22 +751,14 @@ Partial Public Class EARLForIXSAVIO
                             SwitchPage(2)
 
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Duty Timers Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Duty Timers Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.Settings_Fail
                             SwitchPage(7)
                         End If
 
                     Case Is = "ICM 2.0"
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_PARTICLECOUNTER / 256), EEPROM_PARTICLECOUNTER - Int(EEPROM_PARTICLECOUNTER / 256) * 256, 10) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for ICM 2.0 Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for ICM 2.0 Sent OK", False)
 
                             Label_IOSelected.Text = "ICM 2.0 Particle Counter"
 
@@ -931,22 +769,14 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2)
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for ICM 2.0 Settings Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for ICM 2.0 Settings Failed to Send", False)
                             PictureBox2.Image = My.Resources.Settings_Fail
                             SwitchPage(7)
                         End If
                     Case Is = "Motor Drive"
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_DOSING / 256), EEPROM_DOSING - Int(EEPROM_DOSING / 256) * 256, 10) = True Then
 
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Motor Drive Settings Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Motor Drive Settings Sent OK", False)
 
                             Label_IOSelected.Text = "Motor Drive/Dosing Setup"
 
@@ -957,11 +787,7 @@ Partial Public Class EARLForIXSAVIO
 
                             SwitchPage(2)
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for Motor Drive Settings Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for Motor Drive Settings Failed to Send", False)
                             PictureBox2.Image = My.Resources.Settings_Fail
                             SwitchPage(7)
                         End If
@@ -975,11 +801,7 @@ Partial Public Class EARLForIXSAVIO
                             ' Timers is refused while a file image is in use, like Version, and
                             ' both show Not_Available on page 7.
                             If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_TIMERSINFO / 256), EEPROM_TIMERSINFO - Int(EEPROM_TIMERSINFO / 256) * 256, 6) = True Then
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
-                                FeedbackText = "Request for System Timers Sent OK"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("Request for System Timers Sent OK", False)
 
                                 Label_IOSelected.Text = "System Timer Information"
 
@@ -995,11 +817,7 @@ Partial Public Class EARLForIXSAVIO
 
                                 SwitchPage(2) 'Switch to the Page holding the DGV
                             Else
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
-                                FeedbackText = "Request for System Timers Failed to Send"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("Request for System Timers Failed to Send", False)
                                 PictureBox2.Image = My.Resources.Timer_Fail
                                 SwitchPage(7)
                             End If
@@ -1016,11 +834,7 @@ Partial Public Class EARLForIXSAVIO
                             ' Version uses command 5, with MAX_LINES in the last position where
                             ' the block reads pass a size per block.
                             If IXSAVIO_SendUSBRead(5, 80, 0, 0, MAX_LINES) = True Then 'Special Command to Read Version String
-                                Dim FeedbackText As String
-                                Dim StartMsgBox As Boolean
-                                FeedbackText = "Request for System Version Sent OK"
-                                StartMsgBox = False
-                                WriteToConsole(FeedbackText, StartMsgBox)
+                                WriteToConsole("Request for System Version Sent OK", False)
                                 Label_IOSelected.Text = "System Version Information"
 
                                 Button_Download_PreCheck.Text = "n/a"
@@ -1064,11 +878,7 @@ Partial Public Class EARLForIXSAVIO
                         ' The OEM passkey is read as 2 at its own address, separate from the
                         ' 15-byte Security block.
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SECURITY_OEMPASSKEY / 256), EEPROM_SECURITY_OEMPASSKEY - Int(EEPROM_SECURITY_OEMPASSKEY / 256) * 256, 2) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for OEM Passkey Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for OEM Passkey Sent OK", False)
 
                             Panel_IOSelectorSub.Visible = False 'Close Sub Selector
 
@@ -1077,11 +887,7 @@ Partial Public Class EARLForIXSAVIO
                             SwitchPage(2)
 
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for  OEM Passkey Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for  OEM Passkey Failed to Send", False)
                             PictureBox2.Image = My.Resources.OEM_Fail
                             SwitchPage(7)
                         End If
@@ -1098,11 +904,7 @@ Partial Public Class EARLForIXSAVIO
 
 
                         If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_OEM / 256), EEPROM_OEM - Int(EEPROM_OEM / 256) * 256, 30) = True Then
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for OEM Setting Sent OK"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for OEM Setting Sent OK", False)
 
                             Panel_IOSelectorSub.Visible = False 'Close Sub Selector
 
@@ -1111,11 +913,7 @@ Partial Public Class EARLForIXSAVIO
                             SwitchPage(2)
 
                         Else
-                            Dim FeedbackText As String
-                            Dim StartMsgBox As Boolean
-                            FeedbackText = "Request for OEM Setting Failed to Send"
-                            StartMsgBox = False
-                            WriteToConsole(FeedbackText, StartMsgBox)
+                            WriteToConsole("Request for OEM Setting Failed to Send", False)
                             PictureBox2.Image = My.Resources.OEM_Fail
                             SwitchPage(7)
                         End If

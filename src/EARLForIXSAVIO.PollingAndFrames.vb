@@ -6,7 +6,6 @@ Partial Public Class EARLForIXSAVIO
 #Region "IXSAVIO Functions"
 
     Private Sub Timer_1s_Tick(sender As Object, e As EventArgs) Handles Timer_1s.Tick
-        Dim dummy As String
 
         ' pingfeedback is a seconds countdown and is unsigned, so it is decremented only above
         ' zero. At zero the unit is shown as not connected.
@@ -16,14 +15,12 @@ Partial Public Class EARLForIXSAVIO
             If IXSAVIO_SendUSBRead(&H4, &H50, &H0, &H0, &H50) Then
 
                 If IXSAVIO_BasicConsole.Hide_Polling_Message = False Then
-                    dummy = "Polling IXSAVIO Unit Command Sent OK"
-                    WriteToConsole(dummy, False)
+                    WriteToConsole("Polling IXSAVIO Unit Command Sent OK", False)
                 End If
 
             Else
 
-                dummy = "Polling IXSAVIO Unit Command Failed to Send"
-                WriteToConsole(dummy, False)
+                WriteToConsole("Polling IXSAVIO Unit Command Failed to Send", False)
 
             End If
         End If
@@ -35,8 +32,7 @@ Partial Public Class EARLForIXSAVIO
                     ' countdown that stays above that sends no pings.
                     If pingfeedback < 3 Then
                         If IXSAVIO_SendUSBRead(&H0, &H50, &H0, &H2, &H1) = False Then
-                            dummy = "Ping Request Failed To Send - Check Coms Port Connections"
-                            WriteToConsole(dummy, False)
+                            WriteToConsole("Ping Request Failed To Send - Check Coms Port Connections", False)
                         End If
                     End If
                 End If
@@ -126,10 +122,8 @@ Partial Public Class EARLForIXSAVIO
                         ' page.
                         pingfeedback = 60
                     Else
-                        dummy = "Failed Writing to device, Page " & (CurrentEEPROMWriteMessage + 1).ToString & " off " & EEPROM_EEPROMPAGES.ToString
-                        WriteToConsole(dummy, False)
-                        dummy = "Process aborted"
-                        WriteToConsole(dummy, False)
+                        WriteToConsole("Failed Writing to device, Page " & (CurrentEEPROMWriteMessage + 1).ToString & " off " & EEPROM_EEPROMPAGES.ToString, False)
+                        WriteToConsole("Process aborted", False)
                         ' Zeroing the countdown makes the next tick show the unit as not
                         ' connected.
                         pingfeedback = 0
@@ -138,8 +132,7 @@ Partial Public Class EARLForIXSAVIO
 
                 Else
 
-                    dummy = "IXSAVIO Image Upload Completed"
-                    WriteToConsole(dummy, False)
+                    WriteToConsole("IXSAVIO Image Upload Completed", False)
                     IXSAVIOReadWrite_Panel_Label.Text = "IXSAVIO Image Upload Completed"
                     ' 5 seconds of "Download complete" before the panel hides.
                     pingfeedback = 5
@@ -150,12 +143,10 @@ Partial Public Class EARLForIXSAVIO
                     ' In image mode this reboot request uses memory type 3, which image mode never
                     ' serves, so the manual-restart message is shown.
                     If IXSAVIO_SendUSBRead(&H3, &H0, &H0, &H9, &H0) Then
-                        dummy = "System Reboot Request Sent OK"
-                        WriteToConsole(dummy, False)
+                        WriteToConsole("System Reboot Request Sent OK", False)
                         MsgBox("IXSAVIO Image downloaded and System Rebooted", MsgBoxStyle.OkOnly)
                     Else
-                        dummy = "System Reboot Request Failed to Send"
-                        WriteToConsole(dummy, False)
+                        WriteToConsole("System Reboot Request Failed to Send", False)
                         MsgBox("IXSAVIO Image downloaded, Manual Restart of IXSAVIO Panel is required", MsgBoxStyle.OkOnly)
                     End If
 
@@ -218,82 +209,70 @@ Partial Public Class EARLForIXSAVIO
 #Region "Manual Control Buttons"
 
     Private Sub Button_NavUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim dummy As String
         ' The poll flag is cleared only for this send and restored to its saved value, so a click
         ' never changes polling state. The command code travels in the StartLSB position.
-        Dim cReq As Boolean = ConnectedRequest
+        Dim ConnectedRequestCache As Boolean = ConnectedRequest
         ConnectedRequest = False
 
         If IXSAVIO_SendUSBRead(&H3, &H0, &H0, &H3, &H0) Then
 
-            dummy = "Navigate Up Sent OK"
-            WriteToConsole(dummy, False)
+            WriteToConsole("Navigate Up Sent OK", False)
 
         Else
 
-            dummy = "Navigate Up Failed to Send"
-            WriteToConsole(dummy, False)
+            WriteToConsole("Navigate Up Failed to Send", False)
 
         End If
-        ConnectedRequest = cReq
+        ConnectedRequest = ConnectedRequestCache
 
     End Sub
 
     Private Sub Button_NavDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim dummy As String
-        Dim cReq As Boolean = ConnectedRequest
+        Dim ConnectedRequestCache As Boolean = ConnectedRequest
         ConnectedRequest = False
 
         If IXSAVIO_SendUSBRead(&H3, &H0, &H0, &H4, &H0) Then
 
-            dummy = "Navigate Down Sent OK"
-            WriteToConsole(dummy, False)
+            WriteToConsole("Navigate Down Sent OK", False)
 
         Else
 
-            dummy = "Navigate Down Failed to Send"
-            WriteToConsole(dummy, False)
+            WriteToConsole("Navigate Down Failed to Send", False)
 
         End If
-        ConnectedRequest = cReq
+        ConnectedRequest = ConnectedRequestCache
     End Sub
 
     Private Sub Button_Stop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim dummy As String
-        Dim cReq As Boolean = ConnectedRequest
+        Dim ConnectedRequestCache As Boolean = ConnectedRequest
         ConnectedRequest = False
 
         If IXSAVIO_SendUSBRead(&H3, &H0, &H0, &H6, &H0) Then
 
-            dummy = "Process Stop Sent OK"
-            WriteToConsole(dummy, False)
+            WriteToConsole("Process Stop Sent OK", False)
 
         Else
 
-            dummy = "Process Stop Failed to Send"
-            WriteToConsole(dummy, False)
+            WriteToConsole("Process Stop Failed to Send", False)
 
         End If
-        ConnectedRequest = cReq
+        ConnectedRequest = ConnectedRequestCache
     End Sub
 
     Private Sub Button_Go_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim dummy As String
-        Dim cReq As Boolean = ConnectedRequest
+        Dim ConnectedRequestCache As Boolean = ConnectedRequest
         ConnectedRequest = False
 
         If IXSAVIO_SendUSBRead(&H3, &H0, &H0, &H5, &H0) Then
 
-            dummy = "Process Go Sent OK"
-            WriteToConsole(dummy, False)
+            WriteToConsole("Process Go Sent OK", False)
 
         Else
 
-            dummy = "Process Go Failed to Send"
-            WriteToConsole(dummy, False)
+            WriteToConsole("Process Go Failed to Send", False)
 
         End If
-        ConnectedRequest = cReq
+        ConnectedRequest = ConnectedRequestCache
     End Sub
 
     Private Sub PictureBox_Go_Click(sender As Object, e As EventArgs) Handles PictureBox_Go.Click

@@ -32,17 +32,17 @@ Partial Public Class EARLForIXSAVIO
                         ' The flag is cleared while the menu command is sent and restored
                         ' afterwards, whether the send succeeded or failed. Code that checks
                         ' ConnectedRequest therefore sees False only for the length of this send.
-                        Dim ResponseLock As Boolean = ConnectedRequest
+                        Dim ConnectedRequestCache As Boolean = ConnectedRequest
                         ConnectedRequest = False
                         If IXSAVIO_SendUSBRead(3, 0, 0, 1, 0) = True Then
                             WriteToConsole("Process Enter Menu Press Sent OK", False)
                         Else
                             WriteToConsole("Process Enter Menu Failed to Send", False)
                         End If
-                        ConnectedRequest = ResponseLock
+                        ConnectedRequest = ConnectedRequestCache
 
                     Case "Exit Menu"
-                        Dim ResponseLock As Boolean = ConnectedRequest
+                        Dim ConnectedRequestCache As Boolean = ConnectedRequest
                         ConnectedRequest = False
                         ' Enter Menu and Exit Menu differ only in the fourth argument, 1 or 2.
                         If IXSAVIO_SendUSBRead(3, 0, 0, 2, 0) = True Then
@@ -50,7 +50,7 @@ Partial Public Class EARLForIXSAVIO
                         Else
                             WriteToConsole("Process Exit Menu Failed to Send", False)
                         End If
-                        ConnectedRequest = ResponseLock
+                        ConnectedRequest = ConnectedRequestCache
 
                 End Select
             Case "File"
