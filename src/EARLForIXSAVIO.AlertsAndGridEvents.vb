@@ -647,7 +647,7 @@ Partial Public Class EARLForIXSAVIO
     Private Sub My_Port1DataRX(ByVal sender As Object, ByVal e As EventArgs)
         ' RXCount is reloaded from RXTimeOut each time data arrives, so the count restarts while
         ' bytes keep coming.
-        RXCount = CType(RXTimeOut, Integer)
+        RXCount = RXTimeOut
         While My_Port1.BytesToRead > 0
             ' SerialInBytes must already hold at least 256 bytes. The index wraps from 255 to 0,
             ' so bytes past the 256th overwrite the start of the buffer.

@@ -162,7 +162,7 @@ Partial Public Class EARLForIXSAVIO
         IXSAVIO_AdvancedConsole.Panel17.BackColor = Color.Blue
         IXSAVIO_AdvancedConsole.Label8.BackColor = Color.Blue
         IXSAVIO_AdvancedConsole.Label8.ForeColor = Color.White
-        IXSAVIO_AdvancedConsole.Label8.Text = "Buffer Image File: " & (BufferImageFile.ToString)
+        IXSAVIO_AdvancedConsole.Label8.Text = "Buffer Image File: " & BufferImageFile
     End Sub
 
     ''' <summary>
@@ -292,13 +292,13 @@ Partial Public Class EARLForIXSAVIO
                 CurrentEEPROMWriteMessage = 0
                 'Set Production Date to 0
                 For i = 378 To 383
-                    EEPROMReadBuffer(i) = CByte(0)
+                    EEPROMReadBuffer(i) = 0
                 Next
                 'Erase the Production bits (5th message sent) to 0
                 For i = 0 To 4
-                    EEPROMReadBuffer(403 + (i * 16)) = CByte(0)
-                    EEPROMReadBuffer(404 + (i * 16)) = CByte(0)
-                    EEPROMReadBuffer(405 + (i * 16)) = CByte(0)
+                    EEPROMReadBuffer(403 + (i * 16)) = 0
+                    EEPROMReadBuffer(404 + (i * 16)) = 0
+                    EEPROMReadBuffer(405 + (i * 16)) = 0
                 Next
                 ' Only the first 100 bytes are staged, matching the 100-byte length of the first
                 ' write message below.
@@ -510,29 +510,29 @@ Partial Public Class EARLForIXSAVIO
         ' Bytes 12 to 16 hold the five checkbox states as 0 or 1. Together with the six analogue
         ' pairs in bytes 0 to 11 this makes the 17 bytes sent.
         If CheckBox1.Checked Then
-            Me.SerialData_DataToWrite(12) = CByte(1)
+            Me.SerialData_DataToWrite(12) = 1
         Else
-            Me.SerialData_DataToWrite(12) = CByte(0)
+            Me.SerialData_DataToWrite(12) = 0
         End If
         If CheckBox2.Checked Then
-            Me.SerialData_DataToWrite(13) = CByte(1)
+            Me.SerialData_DataToWrite(13) = 1
         Else
-            Me.SerialData_DataToWrite(13) = CByte(0)
+            Me.SerialData_DataToWrite(13) = 0
         End If
         If CheckBox3.Checked Then
-            Me.SerialData_DataToWrite(14) = CByte(1)
+            Me.SerialData_DataToWrite(14) = 1
         Else
-            Me.SerialData_DataToWrite(14) = CByte(0)
+            Me.SerialData_DataToWrite(14) = 0
         End If
         If CheckBox4.Checked Then
-            Me.SerialData_DataToWrite(15) = CByte(1)
+            Me.SerialData_DataToWrite(15) = 1
         Else
-            Me.SerialData_DataToWrite(15) = CByte(0)
+            Me.SerialData_DataToWrite(15) = 0
         End If
         If CheckBox5.Checked Then
-            Me.SerialData_DataToWrite(16) = CByte(1)
+            Me.SerialData_DataToWrite(16) = 1
         Else
-            Me.SerialData_DataToWrite(16) = CByte(0)
+            Me.SerialData_DataToWrite(16) = 0
         End If
 
         ' One message is sent per tick. A failed send is only logged and the timer keeps running.

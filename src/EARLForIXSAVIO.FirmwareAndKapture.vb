@@ -351,7 +351,7 @@ Partial Public Class EARLForIXSAVIO
             LinesToSend = 1
         ElseIf (FirmwareLinesCount - (LineNumber + 1) + 1) > MAX_LINES Then
             'THERE ARE MORE LINE TO COMPLETE THAN 40 LINE PACKAGE
-            LinesToSend = 40
+            LinesToSend = MAX_LINES
         Else
             'THERE ARE FEWER LINES TAHN 40 TO COMPLETE
             LinesToSend = FirmwareLinesCount - (LineNumber + 1)
@@ -766,7 +766,7 @@ Partial Public Class EARLForIXSAVIO
         ElseIf Reason = 18 Then 'TEMPERATURE EX
             ' The value is in kelvin. 293 gives 19.85 before rounding to one decimal.
             Dim kStr As String = Format(Value - 273.15, "0.0")
-            DataGridView_Kapture.Rows(LastRecordIndex).Cells(3).Value() = kStr.ToString & Char.ConvertFromUtf32(186) & "C"
+            DataGridView_Kapture.Rows(LastRecordIndex).Cells(3).Value() = kStr & Char.ConvertFromUtf32(186) & "C"
 
         Else
 

@@ -159,7 +159,7 @@ Partial Public Class EARLForIXSAVIO
                     ' Reason 18 subtracts 273.15 before rounding to one decimal, so 300 gives
                     ' 26.85 before rounding.
                     HoldVariable8 = Format(HoldVariable7 - 273.15, "0.0")
-                    EventText += HoldVariable8.ToString
+                    EventText += HoldVariable8
                 Else
                     EventText += HoldVariable7.ToString
                 End If

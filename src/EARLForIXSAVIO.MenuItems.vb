@@ -831,9 +831,9 @@ Partial Public Class EARLForIXSAVIO
                         End If
                     Case Is = "Version"
                         If ReadAndWriteToIXSAVIOImage = False Then
-                            ' Version uses command 5, with MAX_LINES in the last position where
+                            ' Version uses command 5, with 40 in the last position where
                             ' the block reads pass a size per block.
-                            If IXSAVIO_SendUSBRead(5, 80, 0, 0, MAX_LINES) = True Then 'Special Command to Read Version String
+                            If IXSAVIO_SendUSBRead(5, 80, 0, 0, 40) = True Then 'Special Command to Read Version String
                                 WriteToConsole("Request for System Version Sent OK", False)
                                 Label_IOSelected.Text = "System Version Information"
 

@@ -30,11 +30,11 @@ Partial Public Class EARLForIXSAVIO
             DataGridView_Schedule.Rows(rowcounter).Cells(1).Value = RotaData(USBDataBytes(6 + (5 * rowcounter)))
             Dim OnTimeHour As String = Format(USBDataBytes(7 + (5 * rowcounter)), "00")
             Dim OnTimeMin As String = Format(USBDataBytes(8 + (5 * rowcounter)), "00")
-            Dim FinalOnTime As String = OnTimeHour.ToString & ":" & OnTimeMin.ToString
+            Dim FinalOnTime As String = OnTimeHour & ":" & OnTimeMin
             DataGridView_Schedule.Rows(rowcounter).Cells(2).Value = FinalOnTime
             Dim OffTimeHour As String = Format(USBDataBytes(9 + (5 * rowcounter)), "00")
             Dim OffTimeMin As String = Format(USBDataBytes(10 + (5 * rowcounter)), "00")
-            Dim FinalOffTime As String = OffTimeHour.ToString & ":" & OffTimeMin.ToString
+            Dim FinalOffTime As String = OffTimeHour & ":" & OffTimeMin
             DataGridView_Schedule.Rows(rowcounter).Cells(3).Value = FinalOffTime
         Next
     End Sub

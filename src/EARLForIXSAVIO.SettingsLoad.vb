@@ -11,8 +11,8 @@ Partial Public Class EARLForIXSAVIO
         ' becomes "00000101", so character 0 is bit 7. Every helper below receives this text and a
         ' position.
         Dim dataInBinary As String = Convert.ToString(data, 2).PadLeft(8, "0")
-        Dim Analogue_Fail43 As Integer = Convert.ToInt32(USBDataBytes(7))
-        Dim InputType As Integer = Convert.ToInt32(USBDataBytes(8))
+        Dim Analogue_Fail43 As Integer = USBDataBytes(7)
+        Dim InputType As Integer = USBDataBytes(8)
         ' This value is stored in tenths, high byte first: 0x01,0xF4 is 500 and shows as 50.0. The
         ' formatted text is turned back into a Decimal by implicit conversion.
         Dim MaxVal As Decimal = Format((USBDataBytes(9) * 256 + USBDataBytes(10)) / 10, "0.0")
@@ -47,7 +47,7 @@ Partial Public Class EARLForIXSAVIO
                 units = units & Chr(c)
             End If
         Next
-        Dim Fail_delay As Byte = CType(USBDataBytes(35), Byte)
+        Dim Fail_delay As Byte = USBDataBytes(35)
         ' The start address is high byte first in bytes 3 and 4. For 0x01,0x2C it is 300, so the
         ' first row reads "300.0". ConfigByteNumber is UInt16, so start+29 must not pass 65535 or
         ' the += steps throw.
@@ -265,7 +265,7 @@ Partial Public Class EARLForIXSAVIO
         DataGridView_Setting.Rows.Clear()
         Dim data As Byte = USBDataBytes(6)
         Dim dataInBinary As String = Convert.ToString(data, 2).PadLeft(8, "0")
-        Dim data42 As Integer = Convert.ToInt32(USBDataBytes(7))
+        Dim data42 As Integer = USBDataBytes(7)
         ' The trip value is in tenths, high byte first: 0x03,0x20 is 800 and gives 80. There is no
         ' "0.0" formatting step here, unlike the analogue Max and Min.
         Dim data44 As Decimal = ((USBDataBytes(8) * 256 + USBDataBytes(9)) / 10)
@@ -341,7 +341,7 @@ Partial Public Class EARLForIXSAVIO
         ' with no scaling.
         Dim dataSetTime As Decimal = CType(USBDataBytes(7) * 256 + USBDataBytes(8), UInt16)
         Dim dataActiveTime As Decimal = CType(USBDataBytes(9) * 256 + USBDataBytes(10), UInt16)
-        Dim dataActiveMinutes As Decimal = CType(USBDataBytes(11), Byte)
+        Dim dataActiveMinutes As Decimal = USBDataBytes(11)
         Dim reminderName As String = ""
         Dim c As Byte
         ' The name comes from bytes 12 to 21, filtered to 0x20 to 0x7F as in the analogue block.

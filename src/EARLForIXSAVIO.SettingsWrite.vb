@@ -287,7 +287,7 @@ Partial Public Class EARLForIXSAVIO
         DataGridView_Setting.Rows.Clear()
         Dim CurrentIO_BasicSetting As Byte = USBDataBytes(6)
         Dim CurrentIO_BasicBits As String = Convert.ToString(CurrentIO_BasicSetting, 2).PadLeft(8, "0")
-        Dim CurrentIO_TimingSetting As Integer = Convert.ToInt32(USBDataBytes(7))
+        Dim CurrentIO_TimingSetting As Integer = USBDataBytes(7)
         Dim CurrentIO_SetupFlags1 As Byte = USBDataBytes(8)
         Dim CurrentIO_SetupFlags2 As Byte = USBDataBytes(9)
 

@@ -781,9 +781,7 @@ Partial Public Class EARLForIXSAVIO
 
     Public Sub FormatTexbox(ByVal Textboxtoformat As TextBox)
 
-        ' MainPanelBackColor is declared without a type, so it is an Object. CType fails unless it
-        ' holds a Color.
-        Textboxtoformat.BackColor = CType(MainPanelBackColor, Color)
+        Textboxtoformat.BackColor = MainPanelBackColor
         Textboxtoformat.ForeColor = ThemeColour_MainForecolour
 
 
@@ -793,7 +791,7 @@ Partial Public Class EARLForIXSAVIO
 
     Public Sub FormatLabel(ByVal labeltoformat As Label)
 
-        labeltoformat.BackColor = CType(MainPanelBackColor, Color)
+        labeltoformat.BackColor = MainPanelBackColor
 
         labeltoformat.ForeColor = ThemeColour_MainForecolour
 
@@ -803,7 +801,7 @@ Partial Public Class EARLForIXSAVIO
 
     Public Sub FormatCombobox(ByVal Comboboxtoformat As ComboBox)
 
-        Comboboxtoformat.BackColor = CType(MainPanelBackColor, Color)
+        Comboboxtoformat.BackColor = MainPanelBackColor
 
         Comboboxtoformat.ForeColor = ThemeColour_MainForecolour
 
@@ -816,7 +814,7 @@ Partial Public Class EARLForIXSAVIO
 
     Public Sub FormatNumericUpDown(ByVal NumericUpDowntoformat As NumericUpDown)
 
-        NumericUpDowntoformat.BackColor = CType(MainPanelBackColor, Color)
+        NumericUpDowntoformat.BackColor = MainPanelBackColor
 
         NumericUpDowntoformat.ForeColor = ThemeColour_MainForecolour
 

@@ -57,15 +57,11 @@ Partial Public Class EARLForIXSAVIO
                                                         "OEM Setup,2,Passkey,Splashscreen"}
     'Theme Colour Referance
     ReadOnly ThemeColour_MainPanelBackground As Color = Color.FromArgb(30, 24, 35)
-    Friend ReadOnly MainPanelBackColor = Color.FromArgb(11, 7, 17)
+    Friend ReadOnly MainPanelBackColor As Color = Color.FromArgb(11, 7, 17)
     ReadOnly SubPanelBackColor As Color = Color.FromArgb(17, 11, 21)
     ReadOnly ThemeColour_MainForecolour As Color = Color.Silver
     ReadOnly ThemeColour_SelectedForecolour1 As Color = Color.FromArgb(80, 80, 180)
-    ''' <summary>
-    ''' Color.FromArgb throws ArgumentException if MAX_LINES is outside 0 to 255, because it is used
-    ''' here as a colour component.
-    ''' </summary>
-    ReadOnly ThemeColour_SelectedForecolour2 As Color = Color.FromArgb(MAX_LINES, MAX_LINES, 90)
+    ReadOnly ThemeColour_SelectedForecolour2 As Color = Color.FromArgb(40, 40, 90)
     ReadOnly ThemeColour_SelectedForecolour3 As Color = Color.FromArgb(20, 20, 60)
 
     ReadOnly LargeMenuMainFont As New System.Drawing.Font("Krona One", 10, FontStyle.Regular)
@@ -254,7 +250,7 @@ Partial Public Class EARLForIXSAVIO
     ''' This holds 65536 firmware lines, indexed 0 to 65535.
     ''' </summary>
     Dim FirmwareLines(65535) As String
-    'Firmware packets carry up to MAX_LINES hex lines; the version read asks for MAX_LINES bytes
+    'Firmware packets carry up to MAX_LINES hex lines
     Const MAX_LINES As Integer = 40
     Dim FirmwareLinesCount As Integer = 0
     Dim FirmwareLineLoading As Integer = 0
