@@ -107,14 +107,14 @@ Partial Public Class EARLForIXSAVIO
         Dim DataFileLoc As String
         Dim IntCounter As Double
         Dim KaptureCounter As UInteger
-        Dim HoldVariable1 As String
-        Dim HoldVariable2 As String
-        Dim HoldVariable3 As String
-        Dim HoldVariable4 As Byte
-        Dim HoldVariable5 As Byte
-        Dim HoldVariable6 As Byte
-        Dim HoldVariable7 As UShort
-        Dim HoldVariable8 As String
+        Dim Year As String
+        Dim Month As String
+        Dim Day As String
+        Dim Hour As Byte
+        Dim Minute As Byte
+        Dim Reason As Byte
+        Dim Value As UShort
+        Dim kStr As String
 
         DataFileLoc = SaveKaptureLog.FileName
         ' The file is deleted first because every write below appends.
@@ -130,38 +130,38 @@ Partial Public Class EARLForIXSAVIO
         IntCounter = Int(KaptureBaseByte / 8) - 1
         For LoopCounter As Double = 0 To IntCounter
             KaptureCounter = LoopCounter * 8
-            HoldVariable1 = Kapture_Bytes(KaptureCounter).ToString
-            HoldVariable2 = Kapture_Bytes(KaptureCounter + 1).ToString
-            HoldVariable3 = Kapture_Bytes(KaptureCounter + 2).ToString
-            HoldVariable4 = Kapture_Bytes(KaptureCounter + 3)
-            HoldVariable5 = Kapture_Bytes(KaptureCounter + 4)
-            HoldVariable6 = Kapture_Bytes(KaptureCounter + 5)
+            Year = Kapture_Bytes(KaptureCounter).ToString
+            Month = Kapture_Bytes(KaptureCounter + 1).ToString
+            Day = Kapture_Bytes(KaptureCounter + 2).ToString
+            Hour = Kapture_Bytes(KaptureCounter + 3)
+            Minute = Kapture_Bytes(KaptureCounter + 4)
+            Reason = Kapture_Bytes(KaptureCounter + 5)
             ' Bytes 6 and 7 form a big-endian 16-bit value, e.g. 1 and 44 give 300.
-            HoldVariable7 = (Kapture_Bytes(KaptureCounter + 6) * 256) + Kapture_Bytes(KaptureCounter + 7)
+            Value = (Kapture_Bytes(KaptureCounter + 6) * 256) + Kapture_Bytes(KaptureCounter + 7)
 
-            DateText = HoldVariable3 & "/" & HoldVariable2 & "/" & HoldVariable1
-            TimeText = Format(HoldVariable4, "00") & ":" & Format(HoldVariable5, "00")
+            DateText = Day & "/" & Month & "/" & Year
+            TimeText = Format(Hour, "00") & ":" & Format(Minute, "00")
             ' Records whose first byte is 100 or more are skipped, but LoopCounter still advances,
             ' so the Index column can have gaps.
-            If (Convert.ToByte(HoldVariable1) < 100) Then
+            If (Convert.ToByte(Year) < 100) Then
 
                 ' Reason codes above 20 are capped at 20 so the KaptureCode index never goes past
                 ' 20.
-                If (HoldVariable6 > 20) Then
-                    HoldVariable6 = 20
+                If (Reason > 20) Then
+                    Reason = 20
                 End If
 
-                EventText = LoopCounter.ToString & "," & DateText & "," & TimeText & "," & KaptureCode(HoldVariable6) & ","
-                If (HoldVariable6 = 19) Then
+                EventText = LoopCounter.ToString & "," & DateText & "," & TimeText & "," & KaptureCode(Reason) & ","
+                If (Reason = 19) Then
                     ' For reason 19 the 16-bit value is used as an index into SystemStates.
-                    EventText += SystemStates(HoldVariable7)
-                ElseIf (HoldVariable6 = 18) Then
+                    EventText += SystemStates(Value)
+                ElseIf (Reason = 18) Then
                     ' Reason 18 subtracts 273.15 before rounding to one decimal, so 300 gives
                     ' 26.85 before rounding.
-                    HoldVariable8 = Format(HoldVariable7 - 273.15, "0.0")
-                    EventText += HoldVariable8
+                    kStr = Format(Value - 273.15, "0.0")
+                    EventText += kStr
                 Else
-                    EventText += HoldVariable7.ToString
+                    EventText += Value.ToString
                 End If
 
                 EventText += Environment.NewLine

@@ -109,7 +109,7 @@ Partial Public Class EARLForIXSAVIO
                                 ' acknowledgment never reaches the write-queue step below.
                                 SerialInLength = 0
                                 Thread.Sleep(500)
-                                UpdateSchedule2()
+                                UpdateScheduleTanks()
                                 Exit Sub
                             End If
                         End If

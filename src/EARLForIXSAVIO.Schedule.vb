@@ -81,13 +81,10 @@ Partial Public Class EARLForIXSAVIO
             ' The address is sent as a high byte and a low byte. For example, 786 gives 3 and 18.
             ' This reads 15 bytes of the security block so the passkeys are known before any
             ' write.
-            Dim ThreadSendUSB As Boolean = IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SECURITY / 256), (EEPROM_SECURITY - (Int(EEPROM_SECURITY / 256) * 256)), 15)
-            If ThreadSendUSB = True Then
-                Dim Info As String = "Request for Security Setting Sent OK"
-                WriteToConsole(Info, False)
+            If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SECURITY / 256), (EEPROM_SECURITY - (Int(EEPROM_SECURITY / 256) * 256)), 15) = True Then
+                WriteToConsole("Request for Security Setting Sent OK", False)
             Else
-                Dim Info As String = "Request for Security Setting Failed to Send"
-                WriteToConsole(Info, False)
+                WriteToConsole("Request for Security Setting Failed to Send", False)
                 MsgBox("Cannot establish link to IXSAVIO, Update Aborted")
                 SubmitPassword.Passkey_RequestInfo = False
             End If
@@ -169,22 +166,19 @@ Partial Public Class EARLForIXSAVIO
             ' The offset comes from the timer number in column 0, not from the row position. Timer
             ' 25 gives bytes 120 to 124, the last of the 125 bytes sent. Unlike the read reply,
             ' there are no header bytes.
-            Dim EndString1 As Integer = (TimerNo - 1) * 5
-            SerialData_DataToWrite(EndString1) = Sched_RotaValue_Byte
-            SerialData_DataToWrite(EndString1 + 1) = Sched_OnHour
-            SerialData_DataToWrite(EndString1 + 2) = Sched_OnMinute
-            SerialData_DataToWrite(EndString1 + 3) = Sched_OffHour
-            SerialData_DataToWrite(EndString1 + 4) = Sched_OffMinute
+            Dim TimerOffset As Integer = (TimerNo - 1) * 5
+            SerialData_DataToWrite(TimerOffset) = Sched_RotaValue_Byte
+            SerialData_DataToWrite(TimerOffset + 1) = Sched_OnHour
+            SerialData_DataToWrite(TimerOffset + 2) = Sched_OnMinute
+            SerialData_DataToWrite(TimerOffset + 3) = Sched_OffHour
+            SerialData_DataToWrite(TimerOffset + 4) = Sched_OffMinute
 
         Next
 
-        Dim ThreadSendUSB As Boolean = IXSAVIO_SendUSBWrite(0, 81, Int(EEPROM_SCHEDULE / 256), (EEPROM_SCHEDULE - (Int(EEPROM_SCHEDULE / 256) * 256)), 125)
-        If ThreadSendUSB = True Then
-            Dim Info As String = "Schedule Data Sent OK"
-            WriteToConsole(Info, False)
+        If IXSAVIO_SendUSBWrite(0, 81, Int(EEPROM_SCHEDULE / 256), (EEPROM_SCHEDULE - (Int(EEPROM_SCHEDULE / 256) * 256)), 125) = True Then
+            WriteToConsole("Schedule Data Sent OK", False)
         Else
-            Dim Info As String = "Schedule Data Failed to Send"
-            WriteToConsole(Info, False)
+            WriteToConsole("Schedule Data Failed to Send", False)
         End If
 
         SubmitSchedule = False
@@ -196,7 +190,7 @@ Partial Public Class EARLForIXSAVIO
     ''' overwrites the first 25 bytes of SerialData_DataToWrite, the same buffer UpdateSchedule
     ''' fills.
     ''' </summary>
-    Public Sub UpdateSchedule2()
+    Public Sub UpdateScheduleTanks()
         For Counter As Integer = 0 To DataGridView_Schedule.Rows.Count - 1
 
             Dim ValveChosen As Object = DataGridView_Schedule.Rows(Counter).Cells(4).Value '1,2.....
@@ -219,13 +213,10 @@ Partial Public Class EARLForIXSAVIO
 
             SerialData_DataToWrite(Counter) = ValveBeingUsed
         Next
-        Dim ThreadSendUSB As Boolean = IXSAVIO_SendUSBWrite(0, 81, Int(EEPROM_SCHEDULEMANIFOLD / 256), (EEPROM_SCHEDULEMANIFOLD - (Int(EEPROM_SCHEDULEMANIFOLD / 256) * 256)), 25)
-        If ThreadSendUSB = True Then
-            Dim Info As String = "Schedule Tank Data Sent OK"
-            WriteToConsole(Info, False)
+        If IXSAVIO_SendUSBWrite(0, 81, Int(EEPROM_SCHEDULEMANIFOLD / 256), (EEPROM_SCHEDULEMANIFOLD - (Int(EEPROM_SCHEDULEMANIFOLD / 256) * 256)), 25) = True Then
+            WriteToConsole("Schedule Tank Data Sent OK", False)
         Else
-            Dim Info As String = "Schedule tank Data Failed to Send"
-            WriteToConsole(Info, False)
+            WriteToConsole("Schedule tank Data Failed to Send", False)
         End If
 
         SubmitSchedule = False
@@ -309,13 +300,10 @@ Partial Public Class EARLForIXSAVIO
     Private Sub Button_DownloadSettings_PreCheck_Click(sender As Object, e As EventArgs) Handles Button_Download_PreCheck.Click
         If ReadEEPROMRequest = False And WriteEEPROMRequest = False Then
             SubmitPassword.Passkey_RequestInfo = True
-            Dim ThreadSendUSB As Boolean = IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SECURITY / 256), (EEPROM_SECURITY - (Int(EEPROM_SECURITY / 256) * 256)), 15)
-            If ThreadSendUSB = True Then
-                Dim Info As String = "Request for Security Setting Sent OK"
-                WriteToConsole(Info, False)
+            If IXSAVIO_SendUSBRead(0, 80, Int(EEPROM_SECURITY / 256), (EEPROM_SECURITY - (Int(EEPROM_SECURITY / 256) * 256)), 15) = True Then
+                WriteToConsole("Request for Security Setting Sent OK", False)
             Else
-                Dim Info As String = "Request for Security Setting Failed to Send"
-                WriteToConsole(Info, False)
+                WriteToConsole("Request for Security Setting Failed to Send", False)
                 MsgBox("Cannot establish link to IXSAVIO, Update Aborted")
                 SubmitPassword.Passkey_RequestInfo = False
             End If

@@ -11,7 +11,7 @@ Partial Public Class EARLForIXSAVIO
         ' becomes "00000101", so character 0 is bit 7. Every helper below receives this text and a
         ' position.
         Dim dataInBinary As String = Convert.ToString(data, 2).PadLeft(8, "0")
-        Dim Analogue_Fail43 As Integer = USBDataBytes(7)
+        Dim DelayTime As Integer = USBDataBytes(7)
         Dim InputType As Integer = USBDataBytes(8)
         ' This value is stored in tenths, high byte first: 0x01,0xF4 is 500 and shows as 50.0. The
         ' formatted text is turned back into a Decimal by implicit conversion.
@@ -79,9 +79,9 @@ Partial Public Class EARLForIXSAVIO
         If HighLow = 0 Then
             ' Byte 7 is at start+1. Only the label depends on the override; the value is the same
             ' byte either way.
-            Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Trip Delay Time", Analogue_Fail43.ToString, "Int8", Dropdown_Blank)
+            Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Trip Delay Time", DelayTime.ToString, "Int8", Dropdown_Blank)
         Else
-            Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "High Delay Time", Analogue_Fail43.ToString, "Int8", Dropdown_Blank)
+            Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "High Delay Time", DelayTime.ToString, "Int8", Dropdown_Blank)
         End If
         ConfigByteNumber += 1
         ' Byte 8 is at start+2. GetInputType turns the raw code into the text shown.
@@ -265,15 +265,15 @@ Partial Public Class EARLForIXSAVIO
         DataGridView_Setting.Rows.Clear()
         Dim data As Byte = USBDataBytes(6)
         Dim dataInBinary As String = Convert.ToString(data, 2).PadLeft(8, "0")
-        Dim data42 As Integer = USBDataBytes(7)
+        Dim DelayTime As Integer = USBDataBytes(7)
         ' The trip value is in tenths, high byte first: 0x03,0x20 is 800 and gives 80. There is no
         ' "0.0" formatting step here, unlike the analogue Max and Min.
-        Dim data44 As Decimal = ((USBDataBytes(8) * 256 + USBDataBytes(9)) / 10)
-        Dim data46 As Decimal = ((USBDataBytes(10) * 256 + USBDataBytes(11)) / 10)
-        Dim data48 As Byte = USBDataBytes(12)
-        Dim data49 As Byte = USBDataBytes(13)
-        Dim dataInBinary1 As String = Convert.ToString(data48, 2).PadLeft(8, "0")
-        Dim dataInBinary2 As String = Convert.ToString(data49, 2).PadLeft(8, "0")
+        Dim TripValue As Decimal = ((USBDataBytes(8) * 256 + USBDataBytes(9)) / 10)
+        Dim ResetValue As Decimal = ((USBDataBytes(10) * 256 + USBDataBytes(11)) / 10)
+        Dim data1 As Byte = USBDataBytes(12)
+        Dim data2 As Byte = USBDataBytes(13)
+        Dim dataInBinary1 As String = Convert.ToString(data1, 2).PadLeft(8, "0")
+        Dim dataInBinary2 As String = Convert.ToString(data2, 2).PadLeft(8, "0")
         ' The start address is high byte first, as in the analogue block. Each step below matches
         ' the width of the field just shown.
         Dim ConfigByteNumber As UInt16 = CType(USBDataBytes(3) * 256 + USBDataBytes(4), UInt16)
@@ -292,11 +292,11 @@ Partial Public Class EARLForIXSAVIO
         settingValue = GetBinaryAsSecondsMinutes(dataInBinary, 5)
         Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString + ".5", "Delay Units", settingValue, "bit", Dropdown_SecondsMinutes, True)
         ConfigByteNumber += 1
-        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Delay Time", data42.ToString, "Int8", Dropdown_Blank)
+        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Delay Time", DelayTime.ToString, "Int8", Dropdown_Blank)
         ConfigByteNumber += 1
-        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString + "-" + (ConfigByteNumber + 1).ToString, "Trip Value (C)", data44.ToString, "UInt16 x10", Dropdown_Blank)
+        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString + "-" + (ConfigByteNumber + 1).ToString, "Trip Value (C)", TripValue.ToString, "UInt16 x10", Dropdown_Blank)
         ConfigByteNumber += 2
-        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString + "-" + (ConfigByteNumber + 1).ToString, "Reset Value (C)", data46.ToString, "UInt16 x10", Dropdown_Blank)
+        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString + "-" + (ConfigByteNumber + 1).ToString, "Reset Value (C)", ResetValue.ToString, "UInt16 x10", Dropdown_Blank)
         ConfigByteNumber += 2
         settingValue = GetBinaryAsYesNo(dataInBinary1, 0)
         Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString + ".0", "Beacon Alarms", settingValue, "bit", Dropdown_NoYes, True)
@@ -374,28 +374,28 @@ Partial Public Class EARLForIXSAVIO
     Private Sub Communication_LoadfromData(ByVal USBDataBytes() As Byte)
         'erase existing datagrid settings
         DataGridView_Setting.Rows.Clear()
-        Dim data44 As Byte = USBDataBytes(6)
-        Dim data45 As Byte = USBDataBytes(7)
-        Dim data46 As Byte = USBDataBytes(8)
-        Dim data47 As Byte = USBDataBytes(9)
-        Dim dataInBinary As String = Convert.ToString(data47, 2).PadLeft(8, "0")
+        Dim NodeAddress As Byte = USBDataBytes(6)
+        Dim BaudRateCode As Byte = USBDataBytes(7)
+        Dim ParityCode As Byte = USBDataBytes(8)
+        Dim data As Byte = USBDataBytes(9)
+        Dim dataInBinary As String = Convert.ToString(data, 2).PadLeft(8, "0")
         ' Codes past the last choice are replaced before they index the lists. A baud code above 6
         ' shows as entry 3 and a parity code above 2 as entry 0, instead of throwing. The grid
         ' then shows the substituted choice, not the device's byte.
-        If data45 > 6 Then data45 = 3
-        If data46 > 2 Then data46 = 0
+        If BaudRateCode > 6 Then BaudRateCode = 3
+        If ParityCode > 2 Then ParityCode = 0
         Dim ConfigByteNumber As UInt16 = CType(USBDataBytes(3) * 256 + USBDataBytes(4), UInt16)
         Dim settingValue As String
         ' Master/Slave comes from byte 9 and is shown last, at start+3. settingValue is not
         ' reassigned before that row uses it.
         settingValue = GetBinaryAsMasterSlave(dataInBinary, 0)
-        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Node Address", data44.ToString, "Int8", Dropdown_Blank)
+        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Node Address", NodeAddress.ToString, "Int8", Dropdown_Blank)
 
         ConfigByteNumber += 1
         ' This index is within 0 to 6 only because of the clamp above.
-        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Baud Rate", Dropdown_BaudRate(data45), "Int8", Dropdown_BaudRate, True)
+        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Baud Rate", Dropdown_BaudRate(BaudRateCode), "Int8", Dropdown_BaudRate, True)
         ConfigByteNumber += 1
-        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Parity", Dropdown_Parity(data46), "Int8", Dropdown_Parity, True, True)
+        Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Parity", Dropdown_Parity(ParityCode), "Int8", Dropdown_Parity, True, True)
         ConfigByteNumber += 1
         Settings_Digital_DGVRowPopulate(ConfigByteNumber.ToString, "Master/Slave", settingValue, "Int8", Dropdown_MasterSlave, True, True)
 

@@ -243,13 +243,13 @@ Partial Public Class EARLForIXSAVIO
 
         _Address += 1
 
-        Dim _DiveTimeout As Byte = USBDatabytes(14)
-        Settings_Digital_DGVRowPopulate(_Address.ToString, "Drive Timeout (s)", _DiveTimeout.ToString, "Int8", Dropdown_Blank)
+        Dim _DriveTimeout As Byte = USBDatabytes(14)
+        Settings_Digital_DGVRowPopulate(_Address.ToString, "Drive Timeout (s)", _DriveTimeout.ToString, "Int8", Dropdown_Blank)
 
         _Address += 1
 
-        Dim _DiveMinSpeed As Byte = USBDatabytes(15)
-        Settings_Digital_DGVRowPopulate(_Address.ToString, "Drive Min Value (%)", _DiveMinSpeed.ToString, "Int8", Dropdown_Blank)
+        Dim _DriveMinSpeed As Byte = USBDatabytes(15)
+        Settings_Digital_DGVRowPopulate(_Address.ToString, "Drive Min Value (%)", _DriveMinSpeed.ToString, "Int8", Dropdown_Blank)
 
     End Sub
 
