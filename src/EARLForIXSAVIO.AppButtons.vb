@@ -1,8 +1,6 @@
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form
 
-    'Used to change theme colours within run-time - constants are only changeable at design/compile time
-
     Private lastSelectedApp As Button
     Private lastSelectedSubMenu As Button
 

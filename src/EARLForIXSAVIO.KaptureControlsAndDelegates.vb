@@ -62,19 +62,4 @@ Partial Public Class EARLForIXSAVIO
 
 #End Region ' Delegates
 
-
-#Region "Callback Methods That Schedulers Use To Send Callbacks"
-
-#End Region 'Callback Methods
-
-
-#Region " Files "
-
-#End Region ' Files
-
-
-#Region " Comms "
-
-#End Region ' Comms
-
 End Class

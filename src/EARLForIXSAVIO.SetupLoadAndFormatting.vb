@@ -1,22 +1,7 @@
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form
 
-
-    'Const/FIXED Front end colour scheme
-
-    'Variable Front end colour scheme
-
-    'Front end font colour scheme
-
-
-
-    'Front end cell colour scheme
-
-
 #Region "Settings Dropdown lists & populate DGV"
-
-
-    'Settings Amend Screen - Dropdown lists
 
     Private Sub OEMPasskey_LoadfromData(ByVal USBDataBytes As Byte())
 

@@ -3,10 +3,6 @@ Imports System.Text.RegularExpressions
 Partial Public Class EARLForIXSAVIO
     Inherits System.Windows.Forms.Form
 
-
-    'Settings in GUI Colours
-
-
     Private lastSelectedSubApp As Button
 
     ''' <summary>
