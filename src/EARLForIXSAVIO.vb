@@ -273,7 +273,7 @@ Partial Public Class EARLForIXSAVIO
     ''' Theme colours and control formatting are applied before the side menus are built from the
     ''' lists above. The serial port is opened last, after the UI is ready.
     ''' </summary>
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub EARLForIXSAVIO_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = "EARL for IXSAVIO v2.2.0"
         WriteToConsole("Creating Environment", False)
         Me.BackColor = ThemeColour_MainPanelBackground
@@ -407,14 +407,14 @@ Partial Public Class EARLForIXSAVIO
         Me.Refresh()
         MyBase.Show()
         ' The system info panel takes the form height minus 430. For example, a 900-pixel form
-        ' gives 470. The same formula is in Form1_Resize and both must change together.
+        ' gives 470. The same formula is in EARLForIXSAVIO_Resize and both must change together.
         Panel_SystemInfo.Height = Me.Height - 430
         ' Initial focus goes to the picture box rather than the first control in tab order.
         PictureBox2.Select()
     End Sub
 
-    Private Sub Form1_Resize(sender As Object, e As EventArgs) Handles Me.Resize
-        ' This must match the height formula used at the end of Form1_Load.
+    Private Sub EARLForIXSAVIO_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+        ' This must match the height formula used at the end of EARLForIXSAVIO_Load.
         Panel_SystemInfo.Height = Me.Height - 430
     End Sub
 

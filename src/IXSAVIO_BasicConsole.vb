@@ -1,7 +1,7 @@
 Public Class IXSAVIO_BasicConsole
 
     Public Hide_Polling_Message As Boolean = False
-    Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub IXSAVIO_BasicConsole_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
 
