@@ -23,9 +23,9 @@ Partial Public Class EARLForIXSAVIO
     ''' Invoke is synchronous, so a worker thread calling this blocks until the UI thread has
     ''' appended the text.
     ''' </summary>
-    Public Sub AppendRichtTextboxText_threadsafe(ByVal Label As RichTextBox, ByVal [text] As String)
+    Public Sub AppendRichTextboxText_threadsafe(ByVal Label As RichTextBox, ByVal [text] As String)
         If Label.InvokeRequired Then
-            Dim MyDelegate As [AppendRichTextboxText_Delegate] = AddressOf AppendRichtTextboxText_threadsafe
+            Dim MyDelegate As [AppendRichTextboxText_Delegate] = AddressOf AppendRichTextboxText_threadsafe
             ' InvokeRequired is checked on the control but the call is marshalled through Me. Both
             ' must therefore belong to the same UI thread.
             Me.Invoke(MyDelegate, New Object() {Label, [text]})
@@ -172,11 +172,11 @@ Partial Public Class EARLForIXSAVIO
     Private Sub WriteToConsole(ByRef MessageString As String, Optional ByRef hidetime As Boolean = False)
         Dim datenow As String = DateTime.Now.ToString("HH:mm:ss.ff")
         If Not hidetime Then
-            AppendRichtTextboxText_threadsafe(IXSAVIO_BasicConsole.RichTextBox1, datenow & ": " & MessageString & Environment.NewLine)
-            AppendRichtTextboxText_threadsafe(IXSAVIO_AdvancedConsole.RichTextBox1, datenow & ": " & MessageString & Environment.NewLine)
+            AppendRichTextboxText_threadsafe(IXSAVIO_BasicConsole.RichTextBox1, datenow & ": " & MessageString & Environment.NewLine)
+            AppendRichTextboxText_threadsafe(IXSAVIO_AdvancedConsole.RichTextBox1, datenow & ": " & MessageString & Environment.NewLine)
         Else
-            AppendRichtTextboxText_threadsafe(IXSAVIO_BasicConsole.RichTextBox1, MessageString & Environment.NewLine)
-            AppendRichtTextboxText_threadsafe(IXSAVIO_AdvancedConsole.RichTextBox1, datenow & ": " & MessageString & Environment.NewLine)
+            AppendRichTextboxText_threadsafe(IXSAVIO_BasicConsole.RichTextBox1, MessageString & Environment.NewLine)
+            AppendRichTextboxText_threadsafe(IXSAVIO_AdvancedConsole.RichTextBox1, datenow & ": " & MessageString & Environment.NewLine)
         End If
     End Sub
 

@@ -564,7 +564,7 @@ Partial Public Class EARLForIXSAVIO
             ' first.
             SerialData_DataToWrite(0) = BytesToWriteIn
 
-            IXSAVIO_SendUSEEPROMBWrite(1, 81,
+            IXSAVIO_SendUSBEEPROMWrite(1, 81,
             AddressToRead_High,
             AddressToRead_MidHigh,
             AddressToRead_MidLow,

@@ -596,7 +596,7 @@ Partial Public Class EARLForIXSAVIO
     ''' 4-byte-address form of IXSAVIO_SendUSBWrite. The frame is 11 + QuantityBytes long, so the
     ''' count must stay at or below 245. In image mode it returns False.
     ''' </summary>
-    Private Function IXSAVIO_SendUSEEPROMBWrite(ByVal MemoryType As Byte, ByVal CommandByte As Byte, ByVal StartB1 As Byte, ByVal StartB2 As Byte, ByVal StartB3 As Byte, ByVal StartB4 As Byte, ByVal QuantityBytes As Byte) As Boolean
+    Private Function IXSAVIO_SendUSBEEPROMWrite(ByVal MemoryType As Byte, ByVal CommandByte As Byte, ByVal StartB1 As Byte, ByVal StartB2 As Byte, ByVal StartB3 As Byte, ByVal StartB4 As Byte, ByVal QuantityBytes As Byte) As Boolean
         If WaitingOnWriteReply Then Return False
 
         If ReadAndWriteToIXSAVIOImage = False Then
