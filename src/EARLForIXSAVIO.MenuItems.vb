@@ -7,12 +7,10 @@ Partial Public Class EARLForIXSAVIO
 #Region "All Menu Click"
     'Handle All of the Menu Events
     Private Sub AccordianAppbuttonSubMenuClicked(sender As Object, e As EventArgs)
-        Dim r As Regex = New Regex("\<(.+?)\>") 'The Regular Expressions Object to search the Button Object as a String
-        Dim BeyondChevronsOriginal As Regex = New Regex("\>(.+?)\<") 'The Regular Expressions Object to search the Button Object as a String
+        Dim BeyondChevrons As Regex = New Regex("\>(.+?)\<") 'The Regular Expressions Object to search the Button Object as a String
         ' sender is typed Object, so .name here and .backcolor below are late bound. This compiles
         ' only with Option Strict Off, and it fails at run time if the sender has no such member.
-        Dim ClickResult As MatchCollection = r.Matches(sender.name) 'Do the Name Search for the Values in Chevrons
-        Dim ClickResultBeyondChevrons As MatchCollection = BeyondChevronsOriginal.Matches(sender.name) 'Do the Name Search for the Values in Chevrons
+        Dim ClickResultBeyondChevrons As MatchCollection = BeyondChevrons.Matches(sender.name) 'Do the Name Search for the Values in Chevrons
         Dim MenuName As String
         Dim SubMenuName As String
         ' Each match takes the text between a ">" and the next "<", and the "<" it consumes cannot

@@ -8,17 +8,15 @@ Partial Public Class EARLForIXSAVIO
     ''' <summary>
     ''' The sender's Name must hold at least two text runs between a "&gt;" and the next "&lt;": the
     ''' first is the section, the second the option. For example "&lt;a&gt;Live&lt;b&gt;Enter
-    ''' Menu&lt;c&gt;" gives "Live" and "Enter Menu". A name with fewer runs makes matchesb(1)
-    ''' throw.
+    ''' Menu&lt;c&gt;" gives "Live" and "Enter Menu". A name with fewer runs makes
+    ''' ClickResultBeyondChevrons(1) throw.
     ''' </summary>
     Private Sub AccordianSubAppButtonClicked(sender As Object, e As EventArgs)
-        Dim Re1, Re2 As Regex
-        Re1 = New Regex("\<(.+?)\>")
-        Re2 = New Regex("\>(.+?)\<")
-        Dim matches = Re1.Matches(sender.name)
-        Dim matchesb = Re2.Matches(sender.name)
-        Dim SectionName As String = matchesb(0).Groups(1).Value
-        Dim Option_selected As String = matchesb(1).Groups(1).Value
+        Dim BeyondChevrons As Regex
+        BeyondChevrons = New Regex("\>(.+?)\<")
+        Dim ClickResultBeyondChevrons = BeyondChevrons.Matches(sender.name)
+        Dim SectionName As String = ClickResultBeyondChevrons(0).Groups(1).Value
+        Dim Option_selected As String = ClickResultBeyondChevrons(1).Groups(1).Value
 
         Select Case SectionName
             Case "Live"
