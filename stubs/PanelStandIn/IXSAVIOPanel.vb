@@ -1,8 +1,8 @@
 ' STAND-IN: the IXSAVIO control panel, a device that cannot be had here. It sits on the other end
 ' of the serial line and answers the program's frames (as the IXSAVIO_Send... functions in
-' src/EARLForIXSAVIO.PollingAndFrames.vb build them) from its own state: a 768-byte configuration EEPROM, a
-' running clock, simulated inputs, run state and menu, an LCD made from that state, a version
-' block, the Kapture event log and a bootloader.
+' src/EARLForIXSAVIO.PollingAndFrames.vb build them) from its own state: a 768-byte configuration
+' EEPROM, a running clock, simulated inputs, run state and menu, an LCD made from that state, a
+' version block, the Kapture event log and a bootloader.
 Imports System.IO
 Imports System.IO.Ports
 Imports System.Text
